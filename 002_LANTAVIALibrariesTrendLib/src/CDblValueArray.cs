@@ -1,0 +1,7 @@
+namespace LANTAVIA.Libraries.TrendLib
+{
+	public class CDblValueArray : CValueArray<double>
+	{
+		public CDblValueArray() : base() { }
+	}
+}

@@ -1,0 +1,9 @@
+using System;
+
+namespace LANTAVIA.Libraries.TrendLib
+{
+	public class CInt32ValueArray : CValueArray<Int32>
+	{
+		public CInt32ValueArray() : base() { }
+	}
+}

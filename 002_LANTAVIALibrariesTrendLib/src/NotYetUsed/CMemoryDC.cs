@@ -1,0 +1,8 @@
+using System.Drawing.Imaging;
+
+namespace LANTAVIA.Libraries.TrendLib.NotYetUsed
+{
+	public class CMemoryDC
+	{
+	}
+}

@@ -1,0 +1,8 @@
+using System.Windows.Forms;
+
+namespace LANTAVIA.Libraries.TrendLib.NotYetUsed
+{
+	public class CVsFlex
+	{
+	}
+}
