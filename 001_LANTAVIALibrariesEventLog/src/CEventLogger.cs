@@ -27,7 +27,7 @@ namespace LANTAVIA.Libraries.EventLog {
 			}
 			m_Level = level;
 			m_Msg = msg;
-			m_Count = 0;
+			m_Count = 1;
 			return ret;
 		}
 		public CEventLog.eLevel	Level {

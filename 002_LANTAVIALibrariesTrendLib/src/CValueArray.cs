@@ -1,7 +1,6 @@
 using System;
 using System.Collections;
 using LANTAVIA.Libraries.Core.Generic;
-using LANTAVIA.Libraries.Core.Generic.Exceptions;
 
 namespace LANTAVIA.Libraries.TrendLib
 {

@@ -7,7 +7,7 @@ namespace LANTAVIA.Libraries.TrendLib
 
         #region Enums
 
-        public enum eVaError { vaNoError, vaWrongType, vaOverflow, vaUnknown, vaOutOfRange };
+        public enum eVaError { vaNoError, vaWrongType, vaOverflow, vaUnknown, vaOutOfRange, err_Fail };
 
         public enum eSortOrder { NoOrder, Ascending, Descending };
 
