@@ -3,7 +3,7 @@
 # The last line is "N passed, N failed"; the exit code is non-zero when the build or a test fails.
 set -o pipefail
 cd "$(dirname "$0")"
-dotnet build TrendViewer.sln -c Release -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
+dotnet build TrendViewer.sln -c Release -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
 RUNNER=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 ASSEMBLIES=$(ls tests/*/bin/Release/net48/*.Tests.dll)
 export MONO_IOMAP=all

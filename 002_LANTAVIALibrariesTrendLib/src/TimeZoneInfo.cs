@@ -12,6 +12,11 @@ namespace LANTAVIA.Libraries.TrendLib
 
 		private System.TimeZoneInfo m_Zone;
 		private string m_Name;
+		// registry key names of Windows, for machines whose zones are named otherwise
+		private static readonly string[,] m_WindowsNames = {
+			{ "GMT Standard Time", "Europe/London" },
+			{ "W. Europe Standard Time", "Europe/Berlin" },
+			{ "UTC", "Etc/UTC" } };
 
 		#endregion
 		#region constructor
@@ -44,7 +49,13 @@ namespace LANTAVIA.Libraries.TrendLib
 			}
 			try
 			{
-				tzi = new TimeZoneInfo(System.TimeZoneInfo.FindSystemTimeZoneById(name));
+				string id = name;
+				for (int i = 0; i < m_WindowsNames.GetLength(0); i++)
+				{
+					if (m_WindowsNames[i, 0] == name) { id = m_WindowsNames[i, 1]; }
+				}
+				tzi = new TimeZoneInfo(System.TimeZoneInfo.FindSystemTimeZoneById(id));
+				tzi.m_Name = name;
 				return true;
 			}
 			catch (Exception)
@@ -85,15 +96,15 @@ namespace LANTAVIA.Libraries.TrendLib
 		/// daylight bias in minutes
 		public int GetDaylightHashCode()
 		{
-			DateTime now = DateTime.Now;
+			TimeSpan delta = TimeSpan.Zero;
 			foreach (System.TimeZoneInfo.AdjustmentRule rule in m_Zone.GetAdjustmentRules())
 			{
-				if (rule.DateStart <= now && now <= rule.DateEnd)
-				{
-					return -(int)rule.DaylightDelta.TotalMinutes;
+				if (rule.DaylightDelta != TimeSpan.Zero)
+				{	// the latest rule that has a daylight saving time
+					delta = rule.DaylightDelta;
 				}
 			}
-			return m_Zone.SupportsDaylightSavingTime ? -60 : 0;
+			return -(int)delta.TotalMinutes;
 		}
 
 		/// bias in minutes

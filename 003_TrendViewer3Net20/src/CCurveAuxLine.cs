@@ -9,6 +9,12 @@ namespace TrendViewer3.Net20
 {
 	internal class CCurveAuxLine
 	{
+		internal enum eAuxLine
+		{
+			alHorizontal,
+			alVertical
+		}
+
 		private enum eLineType
 		{
 			ltHorizUp,

@@ -1,3 +1,4 @@
+using LANTAVIA.Libraries.TrendLib;
 namespace TrendViewer3.Net20
 {
     using System.Drawing;

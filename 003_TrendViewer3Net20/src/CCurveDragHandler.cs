@@ -5,7 +5,7 @@ namespace TrendViewer3.Net20
     using System;
     using System.Drawing;
     using LANTAVIA.Libraries.Core.Generic;
-    using TrendViewer;
+    using static TrendViewer3.Net20.TrendViewer;
 
     internal class CCurveDragHandler : CCurveHandler
     {

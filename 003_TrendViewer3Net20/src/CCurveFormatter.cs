@@ -4,7 +4,7 @@ using System.Drawing;
 using LANTAVIA.Libraries.Core.Generic;
 using LANTAVIA.Libraries.TrendLib;
 using LANTAVIA.Libraries.TrendLib.MfcLib;
-using TrendViewer;
+using static TrendViewer3.Net20.TrendViewer;
 
 namespace TrendViewer3.Net20
 {

@@ -3,7 +3,6 @@ using System.Drawing.Drawing2D;
 using System.Resources;
 using LANTAVIA.Libraries.Core.Generic;
 using LANTAVIA.Libraries.TrendLib;
-using LANTAVIA.Libraries.TrendLib.DrawObjectModule;
 using LANTAVIA.Libraries.TrendLib.MfcLib;
 
 

@@ -85,7 +85,7 @@ namespace TrendViewer3.Net20
 
 			int type = m_pLegend.GetType();
 			
-			if (type == (short)enumRulerClasses.CROSSHAIR)
+			if (type == (short)CLegendView.lvType.lvCrosshair)
 			{
 				CTrendObiatorData TOD = new 
 					CTrendObiatorData(m_pObiator, CTrendObiator.eEventId.crosshairPosChanged);

@@ -1,6 +1,5 @@
 using LANTAVIA.Libraries;
 using LANTAVIA.Libraries.Core.Generic;
-using LANTAVIA.Libraries.GeneralLibrary;
 using LANTAVIA.Libraries.TrendLib;
 using System;
 using System.Drawing;

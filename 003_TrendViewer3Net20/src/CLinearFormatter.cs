@@ -2,7 +2,7 @@ using LANTAVIA.Libraries.Core.Generic;
 using LANTAVIA.Libraries.TrendLib;
 using LANTAVIA.Libraries.TrendLib.MfcLib;
 using System.Drawing;
-using TrendViewer;
+using static TrendViewer3.Net20.TrendViewer;
 
 
 namespace TrendViewer3.Net20

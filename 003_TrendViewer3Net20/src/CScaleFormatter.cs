@@ -3,8 +3,6 @@ namespace TrendViewer3.Net20
     using LANTAVIA;
     using LANTAVIA.Libraries.Core;
     using LANTAVIA.Libraries.Core.Generic;
-    using LANTAVIA.Libraries.RealDynamics.CommonLib;
-    using LANTAVIA.Libraries.RealDynamics.CommonLib.Net20;
     using LANTAVIA.Libraries.TrendLib;
     using LANTAVIA.Libraries.TrendLib.MfcLib;
     using System;

@@ -18,8 +18,11 @@ namespace TrendViewer3.Net20
 			sgBottom = 1,
 			sgLeft = 2,
 			sgRight = 3,
-			sgLast = 4
+			sgLast = 4,
+			scgDef = sgBottom
 		}
+
+		internal enum eScaleSpace { scsXAxis }
 
 		eScaleGroup m_Group = eScaleGroup.sgInvalid;
 		short m_Row;
@@ -228,9 +231,9 @@ namespace TrendViewer3.Net20
 		// Liefert, ob eine Skale mit StripChart gezeichnet werden muss
 		internal bool IsDrawStripCharts ( )
 		{
-			return (m_StripCharts == enumStripChartsStyle.scStripChartsRightOnly && m_Group == eScaleGroup.sgLeft) ||
-				(m_StripCharts == enumStripChartsStyle.scStripChartsLeftOnly && m_Group == eScaleGroup.sgRight) ||
-				m_StripCharts == enumStripChartsStyle.scStripChartsLeftRight;
+			return (m_StripCharts == enumStripChartsStyle.scRigthSide && m_Group == eScaleGroup.sgLeft) ||
+				(m_StripCharts == enumStripChartsStyle.scLeftSide && m_Group == eScaleGroup.sgRight) ||
+				m_StripCharts == enumStripChartsStyle.scBothSides;
 		}
 
 		// Liefert die sichtbare Skalenposition aus den realen Werte und der Verschiebung

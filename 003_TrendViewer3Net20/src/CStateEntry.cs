@@ -1,5 +1,4 @@
 using System.Drawing;
-using LANTAVIA.Interface.TrendLib;
 using LANTAVIA.Libraries.Core.Generic;
 
 namespace TrendViewer3.Net20

@@ -2,7 +2,6 @@ using System;
 using System.Runtime.InteropServices;
 using LANTAVIA.Libraries.Core.Generic;
 using LANTAVIA.Libraries.TrendLib;
-using TrendViewerLib.Net20;
 
 namespace TrendViewer3.Net20
 {

@@ -5,8 +5,6 @@ using System;
 using System.Collections;
 using LANTAVIA.Libraries.Core.Generic;
 using LANTAVIA.Libraries.TrendLib;
-using LANTAVIA.Libraries.TrendLib.DrawObjectModule;
-using LANTAVIA.Interface.TrendLib;
 using System.Runtime.CompilerServices;
 
 #endregion

@@ -415,7 +415,7 @@ namespace TrendViewer3.Net20
             }
 
             CTrendScale pYScale = GetYScale();
-            if(pYScale.GetStripCharts() != eScaleStripChartType.StripNone && pYScale != pCurve.GetYScale()) {
+            if(pYScale.GetStripCharts() != enumStripChartsStyle.scNoStripCharts && pYScale != pCurve.GetYScale()) {
                 SetFloodStyle(CCurveData.enumFloodStyle.fsNone);
                 return;
             }

@@ -518,14 +518,14 @@ namespace TrendViewer3.Net20
 
                 if (hit == (Int32)CCurveProjectionSegments.eHitPoint.hpCurveCtrl)
                 {
-                    if(moveable == (Int16)CCurveData.enumMoveables.tdCurveMove || moveable == (Int16)CCurveData.enumMoveables.tdCurvePointMove)
+                    if(moveable == (Int16)CCurveData.eCurveMove.mcAll || moveable == (Int16)CCurveData.eCurveMove.mcPoints)
                     {
                         return (Int32)eCurveHit.chCurvePoint;
                     }
                 }
 
-                if(hit == (Int32)CCurveProjectionSegments.eHitPoint.hpCurveShift && (moveable == (Int16)CCurveData.enumMoveables.tdCurveMove || moveable == (Int16)CCurveData.enumMoveables.tdAuxLineMove)
-                    || hit == (Int32)CCurveProjectionSegments.eHitPoint.hpCurveCtrl && moveable == (Int16)CCurveData.enumMoveables.tdAuxLineMove)
+                if(hit == (Int32)CCurveProjectionSegments.eHitPoint.hpCurveShift && (moveable == (Int16)CCurveData.eCurveMove.mcAll || moveable == (Int16)CCurveData.eCurveMove.mcCurve)
+                    || hit == (Int32)CCurveProjectionSegments.eHitPoint.hpCurveCtrl && moveable == (Int16)CCurveData.eCurveMove.mcCurve)
                 {
                     return (Int32)eCurveHit.chCurve;
                 }
@@ -753,7 +753,7 @@ namespace TrendViewer3.Net20
         private bool FloodCurveAllowed(CTrendCurve curve)
         {
             CTrendScale pYScale = curve.GetYScale();
-            if(pYScale.GetStripCharts() != eScaleStripChartType.StripNone && pYScale != GetYScale()) {
+            if(pYScale.GetStripCharts() != enumStripChartsStyle.scNoStripCharts && pYScale != GetYScale()) {
                 return false;
             }
 

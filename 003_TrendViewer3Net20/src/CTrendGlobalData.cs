@@ -1,5 +1,5 @@
 using System.Drawing;
-using TrendViewer;
+using static TrendViewer3.Net20.TrendViewer;
 
 namespace TrendViewer3.Net20
 {

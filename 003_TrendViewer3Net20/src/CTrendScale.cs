@@ -4,6 +4,7 @@ using LANTAVIA.Libraries;
 using LANTAVIA.Libraries.Core.Generic;
 using LANTAVIA.Libraries.TrendLib;
 using LANTAVIA.Libraries.TrendLib.MfcLib;
+using LANTAVIA.Libraries.TrendLib.NotYetUsed;
 using TimeZoneInfo = LANTAVIA.Libraries.TrendLib.TimeZoneInfo;
 
 namespace TrendViewer3.Net20

@@ -24,6 +24,11 @@ namespace TrendViewer3.Net20
                 m_pColRows[index] = matrix.m_pColRows[index].Clone();
         }
 
+		internal int GetRowCount(CScalePosition.eScaleSpace space)
+		{
+			return GetRowCount();
+		}
+
 		internal CTrendScaleMatrix Clone()
 		{
 			return new CTrendScaleMatrix(this);

@@ -98,7 +98,7 @@ namespace TrendViewer3.Net20
 
         internal override TimeZoneInfo GetTimeZoneInfo()
         {
-            if (GetTypeScale() == CTrendScale.enumScaleTypes.tsTime)
+            if (GetTypeScale() == enumScaleTypes.tsTime)
             {
                 return m_TimeZoneInfo.Clone();
             }
@@ -113,7 +113,7 @@ namespace TrendViewer3.Net20
 
         internal override string GetTimeZoneName()
         {
-            if (GetTypeScale() == CTrendScale.enumScaleTypes.tsTime)
+            if (GetTypeScale() == enumScaleTypes.tsTime)
             {
                 return m_TimeZoneInfo.Name;
             }
@@ -123,7 +123,7 @@ namespace TrendViewer3.Net20
 
         internal override bool SetTimeZoneName(string timeZoneName)
         {
-            if (GetTypeScale() != CTrendScale.enumScaleTypes.tsTime)
+            if (GetTypeScale() != enumScaleTypes.tsTime)
             {
                 return false;
             }

@@ -18,7 +18,8 @@ namespace TrendViewer3.Net20 {
 		tcRhombCross,
 		tcOctCross,
 		tcOctX,
-		tcLast = tcOctX
+		tcLast = tcOctX,
+		tcUserDefined
 	};
 	
 	public enum enumCurveTypes {

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 
 namespace LANTAVIA.Libraries
 {
-    internal interface IObserver
+    public interface IObserver
     {
         int GetClassId();
         void Attach(CSubject pSubject, object pData);
@@ -12,7 +12,7 @@ namespace LANTAVIA.Libraries
     }
 
     /// <summary>C# Class for CObserver</summary>
-    internal class CObserver : IObserver
+    public class CObserver : IObserver
     {
 
         #region Construction - Destruction

@@ -1,3 +1,4 @@
+using TrendViewer3.Net20;
 using System.Drawing;
 
 namespace LANTAVIA.Libraries.TrendLib

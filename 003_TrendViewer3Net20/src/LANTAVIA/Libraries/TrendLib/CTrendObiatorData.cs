@@ -1,3 +1,4 @@
+using TrendViewer3.Net20;
 namespace LANTAVIA.Libraries.TrendLib
 {
     /// <summary>C# Class for CTrendObiatorData</summary>

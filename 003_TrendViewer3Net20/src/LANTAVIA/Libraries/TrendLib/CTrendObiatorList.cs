@@ -1,3 +1,4 @@
+using TrendViewer3.Net20;
 using System;
 using System.Collections.Generic;
 
