@@ -9,12 +9,10 @@ ASSEMBLIES=$(ls tests/*/bin/Release/net48/*.Tests.dll)
 export MONO_IOMAP=all
 xvfb-run -a mono "$RUNNER" $ASSEMBLIES -noshadow -parallel none | tee /tmp/xunit-$$.log
 rc=$?
-total=$(grep -oP 'Total: \K[0-9]+' /tmp/xunit-$$.log | tail -1)
-failed=$(grep -oP 'Total: [0-9]+, Errors: [0-9]+, Failed: \K[0-9]+' /tmp/xunit-$$.log | tail -1)
-errors=$(grep -oP 'Total: [0-9]+, Errors: \K[0-9]+' /tmp/xunit-$$.log | tail -1)
-skipped=$(grep -oP 'Skipped: \K[0-9]+' /tmp/xunit-$$.log | tail -1)
+read total errors failed skipped < <(grep -oP '^\s*\S+\s+Total:\s*\K[0-9]+, Errors:\s*[0-9]+, Failed:\s*[0-9]+, Skipped:\s*[0-9]+' /tmp/xunit-$$.log \
+  | tr -d ',' | awk '{t+=$1; e+=$3; f+=$5; s+=$7} END {print t+0, e+0, f+0, s+0}')
 rm -f /tmp/xunit-$$.log
-total=${total:-0}; failed=$(( ${failed:-0} + ${errors:-0} )); skipped=${skipped:-0}
+failed=$(( failed + errors ))
 [ "$total" -gt 0 ] || failed=$(( failed + 1 ))
-echo "$(( total - ${failed:-0} + ${errors:-0} - skipped )) passed, $failed failed"
+echo "$(( total - failed - skipped )) passed, $failed failed"
 [ $rc -eq 0 ] && [ "$failed" -eq 0 ]

@@ -56,6 +56,7 @@ namespace TrendViewer3.Net20
         {
             m_pFireEvent = pFireEvent;
             m_GlobalData = new CTrendGlobalData();
+            m_GlobalData.SetAutoScGrid(true);
         }
 
         internal bool Create()
@@ -327,9 +328,10 @@ namespace TrendViewer3.Net20
             pScale.SetBackColor(m_GlobalData.GetBackColor());
             pScale.SetOvBarBackColor(m_GlobalData.GetOvBarBackColor());
             pScale.SetOvBarRangeColor(m_GlobalData.GetOvBarRangeColor());
-            if (m_GlobalData.GetLogFont() != null)
-            {
-                pScale.SetLogFont(m_GlobalData.GetLogFont());
+            Font font = m_GlobalData.GetLogFont();
+            if (font != null)
+            {   // each scale disposes its font when the size changes: it gets a copy
+                pScale.SetLogFont(new Font(font, font.Style));
             }
             pScale.SetOverviewBar(m_RegionData.GetOverviewBars());
             pScale.SetScaleLegend(m_RegionData.GetScaleLegends());

@@ -65,7 +65,7 @@ Public Class Form1
         Errors = 0
 
         With TrendViewer1.GetXScale(0)
-            .Type = TrendViewer3.Net20.enumScaleTypes.scaleLinear
+            .Type = TrendViewer3.Net20.enumScaleTypes.tsDecimal
             With .Range
                 .ActualMin = 0
                 .ActualMax = 10
