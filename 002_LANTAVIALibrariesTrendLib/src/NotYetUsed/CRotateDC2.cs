@@ -43,7 +43,6 @@ namespace LANTAVIA.Libraries.TrendLib.NotYetUsed
 			{
 				pdc.TranslateTransform(m_Region.Left, m_Region.Top);
 			}
-			if (System.Environment.GetEnvironmentVariable("TVDBG") != null) m_Bitmap.Save("/tmp/mem" + m_Angle + ".png");
 			pdc.RotateTransform(m_Angle);
 			pdc.DrawImage(m_Bitmap, 0, 0, m_Bitmap.Width, m_Bitmap.Height);
 			pdc.Restore(state);
