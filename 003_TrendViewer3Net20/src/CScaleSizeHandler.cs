@@ -125,6 +125,7 @@ namespace TrendViewer3.Net20 {
 
             m_pScaleList.ChangeScaleSize(ref m_pScale, size, false, false, null, false);
             m_pScaleList.ArrangeScales();
+            m_pScale.ScalePosChanged();
 
             Detach();
             base.Detach();

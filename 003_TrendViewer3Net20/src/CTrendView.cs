@@ -1042,7 +1042,7 @@ namespace TrendViewer3.Net20
                 m_pPressedButton = null;
                 m_ButtonList.Update();
             }
-            RequestRefresh();
+            RequestLayout();
         }
 
         internal void OnMouseMove(uint nFlags, Point point)

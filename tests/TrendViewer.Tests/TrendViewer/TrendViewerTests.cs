@@ -1,0 +1,137 @@
+using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Printing;
+using TrendViewer3.Net20;
+using Xunit;
+
+namespace TrendViewer.Tests.TrendViewer
+{
+    // Prints onto a bitmap: the machine has no printer.
+    internal class BitmapPrintController : PrintController
+    {
+        public readonly Bitmap Page = new Bitmap(400, 300);
+        public override void OnStartPrint(PrintDocument document, PrintEventArgs e) { }
+        public override Graphics OnStartPage(PrintDocument document, PrintPageEventArgs e) { return Graphics.FromImage(Page); }
+    }
+
+    // The control's core (CTrendView) through the public API of TrendViewer.
+    public class TrendViewerTests
+    {
+        private static Rectangle CurveArea(TestViewer tv)
+        {
+            int l = 0, t = 0, w = 0, h = 0;
+            tv.GetTrendWindow(ref l, ref t, ref w, ref h);
+            Point p0 = tv.Screen(0, 0), p1 = tv.Screen(10, 10);
+            return Rectangle.FromLTRB(p0.X, p1.Y, p1.X, p0.Y);
+        }
+
+        [Fact]
+        public void DrawsTheCurvesBetweenTheDrawEvents()
+        {
+            var tv = TestViewer.Show();
+            var order = new List<string>();
+            tv.PreDrawCurves += (dc, l, t, w, h) => order.Add("PreDrawCurves");
+            tv.PreDrawCurve += (dc, c, l, t, w, h) => order.Add("PreDrawCurve");
+            tv.PostDrawCurve += (dc, c, l, t, w, h) => order.Add("PostDrawCurve");
+            tv.PostDrawCurves += (dc, l, t, w, h) => order.Add("PostDrawCurves");
+            tv.GetCurve(0).LineStyle.Color = Color.Red;
+            tv.LoadLine();
+            order.Clear();
+            var bmp = tv.Snapshot();
+            Assert.Equal(new[] { "PreDrawCurves", "PreDrawCurve", "PostDrawCurve", "PostDrawCurves" }, order);
+            Assert.True(TestViewer.CountColor(bmp, Color.Red, CurveArea(tv)) > 100);
+            Assert.Equal(Color.Red.ToArgb(), bmp.GetPixel(tv.Screen(5, 5).X, tv.Screen(5, 5).Y).ToArgb());
+        }
+
+        [Fact]
+        public void LockUpdateHoldsRefreshesAndSendsOne()
+        {
+            var tv = TestViewer.Show();
+            tv.LockUpdate = true;
+            tv.Invalidations = 0;
+            tv.TrendBackColor = Color.Yellow;
+            tv.GetYScale(0).Range.ActualMax = 50;
+            Assert.Equal(0, tv.Invalidations);
+            tv.LockUpdate = false;
+            Assert.Equal(1, tv.Invalidations);
+        }
+
+        [Fact]
+        public void CurvesAndScalesGrowAndShrink()
+        {
+            var tv = TestViewer.Show(3, 3);
+            Assert.NotNull(tv.GetCurve(2));
+            Assert.NotNull(tv.GetYScale(2));
+            tv.GetCurve(0).YScale = tv.GetYScale(2);
+            tv.YScales = 1;
+            Assert.Null(tv.GetYScale(1));
+            Assert.Equal(tv.GetYScale(0).Range.ActualMax, tv.GetCurve(0).YScale.Range.ActualMax);
+            tv.Curves = 1;
+            Assert.Null(tv.GetCurve(1));
+            Assert.Equal(1, tv.Curves);
+            tv.Curves = 2;
+            Assert.NotNull(tv.GetCurve(1));
+            tv.Snapshot();
+        }
+
+        [Fact]
+        public void SettingsShowInTheDrawing()
+        {
+            var tv = TestViewer.Show();
+            tv.LoadLine();
+            tv.BackColor = Color.Lime;
+            tv.TrendBackColor = Color.Yellow;
+            var bmp = tv.Snapshot();
+            Assert.Equal(Color.Lime.ToArgb(), bmp.GetPixel(tv.Width - 2, 2).ToArgb());
+            Assert.Equal(Color.Yellow.ToArgb(), bmp.GetPixel(tv.Screen(8, 2).X, tv.Screen(8, 2).Y).ToArgb());
+            var picture = new Bitmap(4, 4);
+            using (var g = Graphics.FromImage(picture)) g.Clear(Color.Magenta);
+            tv.TrendPicture = picture;
+            bmp = tv.Snapshot();
+            Assert.Equal(Color.Magenta.ToArgb(), bmp.GetPixel(tv.Screen(8, 2).X, tv.Screen(8, 2).Y).ToArgb());
+            Assert.False(tv.SetTrendWindow(0, 0, 0, 10));
+        }
+
+        [Fact]
+        public void PrintsTheChartWithItsLegend()
+        {
+            var tv = TestViewer.Show();
+            tv.GetCurve(0).LineStyle.Color = Color.Red;
+            tv.GetCurve(0).Text = "Line";
+            tv.LoadLine();
+            var page = new Bitmap(800, 1000);
+            using (var g = Graphics.FromImage(page))
+            {
+                g.Clear(Color.White);
+                var graphics = g;
+                tv.PrintTrend(ref graphics, 0, 0, 800, 1000, false, enumPrintLegendStyles.plBottom);
+            }
+            Assert.True(TestViewer.CountColor(page, Color.Red, new Rectangle(0, 0, 800, 1000)) > 200);
+            var screen = tv.Snapshot();
+            Assert.Equal(Color.Red.ToArgb(), screen.GetPixel(tv.Screen(5, 5).X, tv.Screen(5, 5).Y).ToArgb());
+
+            var doc = new PrintDocument { PrintController = new BitmapPrintController() };
+            int pages = 0;
+            doc.PrintPage += (s, e) => pages++;
+            tv.PrintTrend(doc, 0, 0, 400, 300, true, enumPrintLegendStyles.plNoLegend);
+            Assert.Equal(1, pages);
+            Assert.True(TestViewer.CountColor(((BitmapPrintController)doc.PrintController).Page, Color.Red, new Rectangle(0, 0, 400, 300)) > 100);
+        }
+
+        [Fact]
+        public void RangeAndTickTextEventsReachTheHost()
+        {
+            var tv = TestViewer.Show();
+            tv.LoadLine();
+            int changed = 0;
+            tv.YScActualRangeChanged += (s, a, b) => changed++;
+            tv.GetYScale(0).Range.ActualMax = 20;
+            Assert.Equal(1, changed);
+            Assert.Equal(20, tv.GetYScale(0).Range.ActualMax);
+            var texts = new List<string>();
+            tv.XScaleTickText += (object s, int pos, ref string text) => { texts.Add(text); text = "#" + text; };
+            tv.Snapshot();
+            Assert.Contains("5", texts);
+        }
+    }
+}
