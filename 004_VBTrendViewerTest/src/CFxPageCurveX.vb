@@ -301,7 +301,7 @@ Public Class CFxPageCurveX : Inherits CFxPageTrend
 
             strValue = "NOT IMPLEMENTED"
 
-            strValue = curve.GetAuxValue(TrendViewer3.Net20.enumCurveAuxLine.curveAuxUpper)
+            strValue = curve.GetAuxValue(TrendViewer3.Net20.enumCurveAuxLine.crvAuxLineFirst)
 
             m_VsFlex.AddItem(vbTab & param & vbTab & strValue & vbTab & 0 & vbTab & vbTab & "Defines the upper auxiliary lines.")
 
@@ -312,7 +312,7 @@ Public Class CFxPageCurveX : Inherits CFxPageTrend
 
             strValue = "NOT IMPLEMENTED"
 
-            strValue = curve.GetAuxValue(TrendViewer3.Net20.enumCurveAuxLine.curveAuxLower)
+            strValue = curve.GetAuxValue(TrendViewer3.Net20.enumCurveAuxLine.crvAuxLineSecond)
 
             m_VsFlex.AddItem(vbTab & param & vbTab & strValue & vbTab & 0 & vbTab & vbTab & "Defines the lower auxiliary lines.")
 
@@ -325,7 +325,7 @@ Public Class CFxPageCurveX : Inherits CFxPageTrend
 
             ' One Visible row stands for both auxiliary lines and is read from the upper line
             ' only. WriteTrendData applies it to both lines.
-            strValue = CTrendSettingsConverter.GetBoolStr(curve.GetAuxVisible(TrendViewer3.Net20.enumCurveAuxLine.curveAuxUpper))
+            strValue = CTrendSettingsConverter.GetBoolStr(curve.GetAuxVisible(TrendViewer3.Net20.enumCurveAuxLine.crvAuxLineFirst))
 
             m_VsFlex.AddItem(vbTab & param & vbTab & strValue & vbTab & 1 & vbTab & vbTab & "Defines whether the auxiliary lines of a specified curve should be displayed.")
 
@@ -557,7 +557,7 @@ Public Class CFxPageCurveX : Inherits CFxPageTrend
 
             ' A related curve index is only shown for curve flood. Every other style shows -1,
             ' which WriteTrendData then ignores.
-            If curve.FloodStyle = TrendViewer3.Net20.CCurveData.enumFloodStyle.curveFlood Then
+            If curve.FloodStyle = TrendViewer3.Net20.CCurveData.enumFloodStyle.fSCurve Then
                 strValue = curve.FloodCurve.Index
             Else
                 strValue = -1
@@ -937,18 +937,18 @@ Public Class CFxPageCurveX : Inherits CFxPageTrend
             k = k + 1
 
             'AuxLineUpper
-            curve.SetAuxValue(TrendViewer3.Net20.enumCurveAuxLine.curveAuxUpper, m_VsFlex.ValueMatrix(k, 2))
+            curve.SetAuxValue(TrendViewer3.Net20.enumCurveAuxLine.crvAuxLineFirst, m_VsFlex.ValueMatrix(k, 2))
             k = k + 1
 
             'AuxLineLower
-            curve.SetAuxValue(TrendViewer3.Net20.enumCurveAuxLine.curveAuxLower, m_VsFlex.ValueMatrix(k, 2))
+            curve.SetAuxValue(TrendViewer3.Net20.enumCurveAuxLine.crvAuxLineSecond, m_VsFlex.ValueMatrix(k, 2))
             k = k + 1
 
             ' Visible
-            curve.SetAuxVisible(TrendViewer3.Net20.enumCurveAuxLine.curveAuxUpper, CTrendSettingsConverter.GetBoolVal(m_VsFlex.TextMatrix(k, 2)))
+            curve.SetAuxVisible(TrendViewer3.Net20.enumCurveAuxLine.crvAuxLineFirst, CTrendSettingsConverter.GetBoolVal(m_VsFlex.TextMatrix(k, 2)))
             ' Both auxiliary lines get the visibility from the single shared row, matching how
             ' it was read from the upper line.
-            curve.SetAuxVisible(TrendViewer3.Net20.enumCurveAuxLine.curveAuxLower, CTrendSettingsConverter.GetBoolVal(m_VsFlex.TextMatrix(k, 2)))
+            curve.SetAuxVisible(TrendViewer3.Net20.enumCurveAuxLine.crvAuxLineSecond, CTrendSettingsConverter.GetBoolVal(m_VsFlex.TextMatrix(k, 2)))
             k = k + 1
 
             ' LineStyle Color
@@ -1034,7 +1034,7 @@ Public Class CFxPageCurveX : Inherits CFxPageTrend
             k = k + 1
 
             'FloodCurve
-            If curve.FloodStyle = TrendViewer3.Net20.CCurveData.enumFloodStyle.curveFlood Then
+            If curve.FloodStyle = TrendViewer3.Net20.CCurveData.enumFloodStyle.fSCurve Then
                 ' Reached only for curve flood. For any other style the related curve cell, -1
                 ' when read, is ignored and FloodCurve keeps its previous value.
                 Dim c As Integer = m_VsFlex.ValueMatrix(k, 2)

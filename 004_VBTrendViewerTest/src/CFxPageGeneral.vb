@@ -145,7 +145,7 @@ Public Class CFxPageGeneral
             rpos += 1
             SetRowInformation(rpos, "True|False") '  sets object type
             'Zoom
-            m_LassoZoomActive = m_TrendViewer.Zoom = enumTrendZoom.tvZoom_lasso
+            m_LassoZoomActive = m_TrendViewer.Zoom = enumTrendZoom.tzLassoZoom
             grp = "Lasso Zoom"
             par = "NOT IMPLEMENTED"
             par = CTrendSettingsConverter.GetBoolStr(m_LassoZoomActive)
@@ -280,14 +280,14 @@ Public Class CFxPageGeneral
             ' This first pass uses the lasso choice cached by ReadTrendData, because the Lasso
             ' Zoom row is read only below. IIf evaluates both branches and returns Object, which
             ' is converted back to enumTrendZoom on assignment.
-            m_TrendViewer.Zoom = IIf(isZoomEnabled, IIf(m_LassoZoomActive, enumTrendZoom.tvZoom_lasso, enumTrendZoom.tvZoom_area), enumTrendZoom.tvZoom_off)
+            m_TrendViewer.Zoom = IIf(isZoomEnabled, IIf(m_LassoZoomActive, enumTrendZoom.tzLassoZoom, enumTrendZoom.tzZoom), enumTrendZoom.tzNoZoom)
             rpos += 1
             m_LassoZoomActive = CTrendSettingsConverter.GetBoolVal(m_VsFlex.TextMatrix(rpos, 2))
             ' The freshly read lasso choice replaces the mode only while zoom is on. With Zooming
             ' false the mode stays off and the choice is only remembered.
             If CInt(m_TrendViewer.Zoom) > 0 Then
                 ' set lasso once again
-                m_TrendViewer.Zoom = IIf(m_LassoZoomActive, enumTrendZoom.tvZoom_lasso, enumTrendZoom.tvZoom_area)
+                m_TrendViewer.Zoom = IIf(m_LassoZoomActive, enumTrendZoom.tzLassoZoom, enumTrendZoom.tzZoom)
             End If
             'Crosshair
             Dim crosshair As TrendViewer3.Net20.CTVCrosshair = m_TrendViewer.Crosshair

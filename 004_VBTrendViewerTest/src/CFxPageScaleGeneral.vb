@@ -118,25 +118,25 @@ Public Class CFxPageScaleGeneral
 
             itemText = "Margin Width Factor Left"
             itemSetting = "NOT IMPLEMENTED"
-            itemSetting = m_TrendViewer.GetMarginFactor(enumMargins.MARGIN_LEFT)
+            itemSetting = m_TrendViewer.GetMarginFactor(enumMargins.rmLeft)
             m_VsFlex.AddItem(vbTab & itemText & vbTab & itemSetting & vbTab & 0 & vbTab & vbTab & "Margin Width Factor Left.")
             row += 1
 
             itemText = "Margin Width Factor Top"
             itemSetting = "NOT IMPLEMENTED"
-            itemSetting = m_TrendViewer.GetMarginFactor(enumMargins.MARGIN_TOP)
+            itemSetting = m_TrendViewer.GetMarginFactor(enumMargins.rmTop)
             m_VsFlex.AddItem(vbTab & itemText & vbTab & itemSetting & vbTab & 0 & vbTab & vbTab & "Margin Width Factor Top.")
             row += 1
 
             itemText = "Margin Width Factor Right"
             itemSetting = "NOT IMPLEMENTED"
-            itemSetting = m_TrendViewer.GetMarginFactor(enumMargins.MARGIN_RIGHT)
+            itemSetting = m_TrendViewer.GetMarginFactor(enumMargins.rmRight)
             m_VsFlex.AddItem(vbTab & itemText & vbTab & itemSetting & vbTab & 0 & vbTab & vbTab & "Margin Width Factor Right.")
             row += 1
 
             itemText = "Margin Width Factor Bottom"
             itemSetting = "NOT IMPLEMENTED"
-            itemSetting = m_TrendViewer.GetMarginFactor(enumMargins.MARGIN_BOTTOM)
+            itemSetting = m_TrendViewer.GetMarginFactor(enumMargins.rmBottom)
             m_VsFlex.AddItem(vbTab & itemText & vbTab & itemSetting & vbTab & 0 & vbTab & vbTab & "Margin Width Factor Bottom.")
             row += 1
 
@@ -244,13 +244,13 @@ Public Class CFxPageScaleGeneral
             row += 1
             m_TrendViewer.ScaleWidthFactor = m_VsFlex.ValueMatrix(row, 2)
             row += 1
-            m_TrendViewer.SetMarginFactor(enumMargins.MARGIN_LEFT, m_VsFlex.ValueMatrix(row, 2))
+            m_TrendViewer.SetMarginFactor(enumMargins.rmLeft, m_VsFlex.ValueMatrix(row, 2))
             row += 1
-            m_TrendViewer.SetMarginFactor(enumMargins.MARGIN_TOP, m_VsFlex.ValueMatrix(row, 2))
+            m_TrendViewer.SetMarginFactor(enumMargins.rmTop, m_VsFlex.ValueMatrix(row, 2))
             row += 1
-            m_TrendViewer.SetMarginFactor(enumMargins.MARGIN_RIGHT, m_VsFlex.ValueMatrix(row, 2))
+            m_TrendViewer.SetMarginFactor(enumMargins.rmRight, m_VsFlex.ValueMatrix(row, 2))
             row += 1
-            m_TrendViewer.SetMarginFactor(enumMargins.MARGIN_BOTTOM, m_VsFlex.ValueMatrix(row, 2))
+            m_TrendViewer.SetMarginFactor(enumMargins.rmBottom, m_VsFlex.ValueMatrix(row, 2))
             row += 1
             ' One grid row sets the follow-mode button of both x scales.
             SC0.FollowModeButton = CTrendSettingsConverter.GetBoolVal(m_VsFlex.TextMatrix(row, 2))

@@ -241,12 +241,12 @@ Public Class CFxPageXScale
                ' On a time scale the range limits are shown as date text with code 5; on any
                ' other type they are plain numbers with code 0. The next three range rows follow
                ' the same rule.
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    sValue = m_DateTime.ConvertToString(r.Min)
                Else
                    sValue = CStr(r.Min)
                End If
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    m_VsFlex.AddItem(vbTab & sRowName & vbTab & sValue & vbTab & _
                            CStr(5) & vbTab & vbTab & _
                      "Highest or lowest value that the upper limits or the lower limits can have as well as" _
@@ -262,12 +262,12 @@ Public Class CFxPageXScale
                iRow = iRow + 1
                sRowName = "Maximum Displayrange"
                sValue = "NOT IMPLEMENTED"
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    sValue = m_DateTime.ConvertToString(r.Max)
                Else
                    sValue = CStr(r.Max)
                End If
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    m_VsFlex.AddItem(vbTab & sRowName & vbTab & sValue & vbTab & _
                            CStr(5) & vbTab & vbTab & _
                      "Highest or lowest value that the upper limits or the lower limits can have as well as" _
@@ -293,12 +293,12 @@ Public Class CFxPageXScale
                iRow = iRow + 1
                sRowName = "Initial Minimum Displayrange"
                sValue = "NOT IMPLEMENTED"
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    sValue = m_DateTime.ConvertToString(r.ActualMin)
                Else
                    sValue = CStr(r.ActualMin)
                End If
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    m_VsFlex.AddItem(vbTab & sRowName & vbTab & sValue & vbTab & _
                            CStr(5) & vbTab & vbTab & _
                      "Limits of the currently displayed scale range. " & _
@@ -314,12 +314,12 @@ Public Class CFxPageXScale
                iRow = iRow + 1
                sRowName = "Initial Maximum Displayrange"
                sValue = "NOT IMPLEMENTED"
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    sValue = m_DateTime.ConvertToString(r.ActualMax)
                Else
                    sValue = CStr(r.ActualMax)
                End If
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    m_VsFlex.AddItem(vbTab & sRowName & vbTab & sValue & vbTab & _
                            CStr(5) & vbTab & vbTab & _
                      "Limits of the currently displayed scale range. " _
@@ -467,7 +467,7 @@ Public Class CFxPageXScale
                'Margin Width Factor Left (x-Scale)
                sRowName = "Margin Width Factor Left"
                sValue = "NOT IMPLEMENTED"
-               sValue = CStr(objScale.GetMarginFactor(enumMargins.enM_LEFT))
+               sValue = CStr(objScale.GetMarginFactor(enumMargins.rmLeft))
                m_VsFlex.AddItem(vbTab & sRowName & vbTab & sValue & vbTab & _
                        CStr(0) & vbTab & vbTab & "Enlarge and/or reduce left x-scale edge " _
                        & "around the factor")
@@ -476,7 +476,7 @@ Public Class CFxPageXScale
                iRow = iRow + 1
                sRowName = "Margin Width Factor Right"
                sValue = "NOT IMPLEMENTED"
-               sValue = CStr(objScale.GetMarginFactor(enumMargins.enM_RIGHT))
+               sValue = CStr(objScale.GetMarginFactor(enumMargins.rmRight))
                m_VsFlex.AddItem(vbTab & sRowName & vbTab & sValue & vbTab & _
                        CStr(0) & vbTab & vbTab & "Enlarge and/or reduce right x-scale edge " _
                        & "around the factor")
@@ -649,7 +649,7 @@ Public Class CFxPageXScale
                ' The parser is chosen by the scale type already set on the control. The Scale
                ' Type row is written further down, so the range rows are parsed by the type from
                ' before this pass, not by a type chosen in the same edit.
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    m_DateTime.ConvertFromString(m_VsFlex.TextMatrix(iRow, iCol), r.Min)
                Else
                    r.Min = m_VsFlex.ValueMatrix(iRow, iCol)
@@ -657,7 +657,7 @@ Public Class CFxPageXScale
 
                'Max (Value oder Time)
                iRow = iRow + 1
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    m_DateTime.ConvertFromString(m_VsFlex.TextMatrix(iRow, iCol), r.Max)
                Else
                    r.Max = m_VsFlex.ValueMatrix(iRow, iCol)
@@ -670,7 +670,7 @@ Public Class CFxPageXScale
 
                'ActualMin
                iRow = iRow + 1
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    m_DateTime.ConvertFromString(m_VsFlex.TextMatrix(iRow, iCol), r.ActualMin)
                Else
                    r.ActualMin = m_VsFlex.ValueMatrix(iRow, iCol)
@@ -678,7 +678,7 @@ Public Class CFxPageXScale
 
                'ActualMax
                iRow = iRow + 1
-               If (objScale.Type = enumScaleTypes.enST_TIME) Then
+               If (objScale.Type = enumScaleTypes.tsTime) Then
                    m_DateTime.ConvertFromString(m_VsFlex.TextMatrix(iRow, iCol), r.ActualMax)
                Else
                    r.ActualMax = m_VsFlex.ValueMatrix(iRow, iCol)
@@ -747,12 +747,12 @@ Public Class CFxPageXScale
                'Margin Width Factor Left (x-Scale)
                iRow = iRow + 1
                value = m_VsFlex.ValueMatrix(iRow, iCol)
-               objScale.SetMarginFactor(enumMargins.enM_LEFT, value)
+               objScale.SetMarginFactor(enumMargins.rmLeft, value)
 
                'Margin Width Factor Right (x-Scale)
                iRow = iRow + 1
                value = m_VsFlex.ValueMatrix(iRow, iCol)
-               objScale.SetMarginFactor(enumMargins.enM_RIGHT, value)
+               objScale.SetMarginFactor(enumMargins.rmRight, value)
 
                'Timezone
                iRow = iRow + 1

@@ -296,13 +296,13 @@ Public Class CFxPageYScale
 
 			subtext = "Margin Width Factor Top"
 			strText = "NOT IMPLEMENTED"
-			strText = CStr(curYScale.GetMarginFactor(enumMargins.AxisMarginTop))
+			strText = CStr(curYScale.GetMarginFactor(enumMargins.rmTop))
 			m_VsFlex.AddItem(vbTab & subtext & vbTab & strText & vbTab & CStr(0) & vbTab & vbTab & "Enlarge and/or reduce left y-scale edge around the factor.")
 			i += 1
 
 			subtext = "Margin Width Factor Bottom"
 			strText = "NOT IMPLEMENTED"
-			strText = CStr(curYScale.GetMarginFactor(enumMargins.AxisMarginBottom))
+			strText = CStr(curYScale.GetMarginFactor(enumMargins.rmBottom))
 			m_VsFlex.AddItem(vbTab & subtext & vbTab & strText & vbTab & CStr(0) & vbTab & vbTab & "Enlarge and/or reduce right y-scale edge around the factor.")
 			i += 1
 
@@ -482,10 +482,10 @@ Public Class CFxPageYScale
 			i += 1
 			' The margin cells are converted from their text. Text that is not numeric throws, the
 			' catch returns False, and every property assigned above keeps its new value.
-			curYScale.SetMarginFactor(enumMargins.AxisMarginTop, CType(m_VsFlex.TextMatrix(CInt(i), 2), Double))
+			curYScale.SetMarginFactor(enumMargins.rmTop, CType(m_VsFlex.TextMatrix(CInt(i), 2), Double))
 
 			i += 1
-			curYScale.SetMarginFactor(enumMargins.AxisMarginBottom, CType(m_VsFlex.TextMatrix(CInt(i), 2), Double))
+			curYScale.SetMarginFactor(enumMargins.rmBottom, CType(m_VsFlex.TextMatrix(CInt(i), 2), Double))
 
 			i += 1
 			i += 1

@@ -114,7 +114,7 @@ Public Class CfrmCurve
         Dim tvTestFunc As New CTestFunc
         ' An exponential X scale always gets exponential X values; otherwise indices 0 to 5 get
         ' linear X and index 6 gets non-linear X.
-        If eType = enumScaleTypes.tvscExponential Then
+        If eType = enumScaleTypes.tsLogarithmic Then
             tvTestFunc.Exponential(xValues, count)
         Else
             If nSel < 6 Then
@@ -168,7 +168,7 @@ Public Class CfrmCurve
             Dim nIndex As Integer = cboCurve1.SelectedIndex
             Dim tvCurve As CTVCurve = m_Trend.GetCurve(nIndex)
             tvRuler = tvCurve.Ruler
-            tvRuler.ViewType = enumRulerStyle.tvrsYT
+            tvRuler.ViewType = enumRulerStyle.rsVerticalRuler
         Else
             tvRuler = m_Trend.Ruler
         End If
@@ -194,7 +194,7 @@ Public Class CfrmCurve
             Dim nIndex As Integer = cboCurve1.SelectedIndex
             Dim tvCurve As CTVCurve = m_Trend.GetCurve(nIndex)
             tvRuler = tvCurve.Ruler
-            tvRuler.ViewType = enumRulerStyle.tvrsYT
+            tvRuler.ViewType = enumRulerStyle.rsVerticalRuler
         Else
             tvRuler = m_Trend.Ruler
         End If
@@ -296,7 +296,7 @@ Public Class CfrmCurve
         tvData.GetDataRange(dXMin, dXMax, dYMin, dYMax)
         dXValue = tvData.XValue
         dYValue = tvData.YValue
-        If nType = enumScaleTypes.tvscTime Then
+        If nType = enumScaleTypes.tsTime Then
             Dim dXMinDateTime As Date = Date.FromOADate(dXMin)
             Dim dXMaxDateTime As Date = Date.FromOADate(dXMax)
             Dim dXValueDateTime As Date = Date.FromOADate(dXValue)
@@ -311,7 +311,7 @@ Public Class CfrmCurve
         Dim tvYScale As CTVYScale = tvCurve.YScale
         nIndex = tvYScale.Index
         ' Y values are always formatted as linear, whatever the Y scale type is.
-        sFormat = tvHelper.GetFormat(enumScaleTypes.tvscLinear)
+        sFormat = tvHelper.GetFormat(enumScaleTypes.tsDecimal)
         txtYDataMin.Text = Format(dYMin, sFormat)
         txtYDataMax.Text = Format(dYMax, sFormat)
         txtCurYData.Text = Format(dYValue, sFormat)
@@ -324,7 +324,7 @@ Public Class CfrmCurve
         End If
         Dim idx As Integer = cboCurve1.SelectedIndex
         Dim tvHelper As New CTVHelper
-        If tvRuler.ViewType = enumRulerStyle.tvrsNone Then
+        If tvRuler.ViewType = enumRulerStyle.rsNoRuler Then
             Exit Sub
         End If
         Dim tvCurve As CTVCurve = m_Trend.GetCurve(idx)
@@ -335,7 +335,7 @@ Public Class CfrmCurve
         Dim sFormat As String = CStr(0)
         ' A YT ruler reports a position on the X scale; any other view type reports a position on
         ' the Y scale.
-        If tvRuler.ViewType = enumRulerStyle.tvrsYT Then
+        If tvRuler.ViewType = enumRulerStyle.rsVerticalRuler Then
             Dim tvXScale As CTVXScale = tvCurve.XScale
             nIndex = tvXScale.Index
             Dim tvXScale2 As CTVXScale = m_Trend.GetXScale(nIndex)
@@ -344,7 +344,7 @@ Public Class CfrmCurve
             sFormat = tvHelper.GetFormat(nType)
             ' Time scales hold OLE Automation dates, so the value is shown as a date rather than
             ' through the numeric format.
-            If nType = enumScaleTypes.tvscTime Then
+            If nType = enumScaleTypes.tsTime Then
                 Dim dateTime As Date = Date.FromOADate(dRulerVal)
                 txtRulerXData.Text = dateTime
             Else
@@ -421,7 +421,7 @@ Public Class CfrmCurve
         Try
 
             Dim lStates As Long
-            Dim nCount As Long = CType(txtCount.Text, [Long])
+            Dim nCount As Long = CLng(txtCount.Text)
             Dim tvCurve As CTVCurve = m_Trend.GetCurve(idx)
             Dim tvData As CTVData = tvCurve.Data
             Dim tvXScale As CTVXScale = m_Trend.GetXScale(0)
@@ -440,7 +440,7 @@ Public Class CfrmCurve
             ' Only indices 0 to nCount - 1 get the entered state. The element at nCount keeps the
             ' default 0.
             For nIndex = 0 To nCount - 1
-                lStates = CType(txtState.Text, [Long])
+                lStates = CLng(txtState.Text)
                 eValues(CType(nIndex, Integer)) = lStates
             Next nIndex
             AddData(idx, xValues, yValues, eValues, m_bIsState, nCount, True)
@@ -459,8 +459,8 @@ Public Class CfrmCurve
         Try
             ' Replacement starts at stored index lStart and always uses test data beginning at the
             ' current time, regardless of existing X values.
-            Dim lStart As Long = CType(txtStart.Text, [Long])
-            Dim nCount As Long = CType(txtCount.Text, [Long])
+            Dim lStart As Long = CLng(txtStart.Text)
+            Dim nCount As Long = CLng(txtCount.Text)
             Dim aktDatumuId As Date = Date.Now
             Dim dStart As Double = aktDatumuId.ToOADate()
             CreateTestData(idx, xValues, yValues, dStart, nCount)
@@ -614,7 +614,7 @@ Public Class CfrmCurve
         Dim trCurve As CTVCurve = m_Trend.GetCurve(0)
         ' An XY curve pairs each X entry with the Y entry at the same index, so both lists must
         ' have the same count.
-        trCurve.TypeTrendCurve = enumCurveTypes.trcByXY
+        trCurve.TypeTrendCurve = enumCurveTypes.tcLinear
         Dim trData As CTVData = trCurve.Data
         Dim lstDate As New List(Of Date)
         Dim lstValues As New List(Of Double)
@@ -647,7 +647,7 @@ Public Class CfrmCurve
         ' setting.
         m_Trend.LockUpdate = True
         m_Trend.Curves = 20
-        m_Trend.CurveButtons = enumCurveButtons.tvcbAuto
+        m_Trend.CurveButtons = enumCurveButtons.cbTop
         Dim tvCurve As CTVCurve = m_Trend.GetCurve(15)
         tvCurve.Enabled = True
         tvCurve.Visible = True
@@ -745,12 +745,12 @@ Public Class CfrmCurve
             Dim tYScale As CTVYScale = m_Trend.GetYScale(idx)
             Dim tPosition As CTVPosition = tYScale.Position
             '(ScaleGroup, startPane, startOrder, height)
-            tPosition.SetPosition(enumScaleGroup.tvsgGroup, 0, idx, 17)
+            tPosition.SetPosition(enumScaleGroup.sgLeft, 0, idx, 17)
         Next
         For idx = 0 To 5
             Dim tYScale As CTVYScale = m_Trend.GetYScale(idx)
             Dim tPosition As CTVPosition = tYScale.Position
-            tPosition.SetPosition(enumScaleGroup.tvsgGroup, 0, idx, 17)
+            tPosition.SetPosition(enumScaleGroup.sgLeft, 0, idx, 17)
         Next
     End Sub
 
@@ -759,7 +759,7 @@ Public Class CfrmCurve
         Dim dValues() As Double, dTimes() As Double, nStates() As Integer
         Dim dTime As Double, tRange As CTVRange
         Dim idx As Integer, nMax As Integer
-        m_Trend.CurveButtons = enumCurveButtons.tvcbAuto
+        m_Trend.CurveButtons = enumCurveButtons.cbTop
         m_Trend.Curves = 20
         '
         'the associated properties are set separately for each trending curve
@@ -768,7 +768,7 @@ Public Class CfrmCurve
         tCurve.YScale = m_Trend.GetYScale(0)
         tCurve.Enabled = True
         tCurve.Visible = True
-        tCurve.Symbol.Value = enumCurveSymbols.tvcsCircle
+        tCurve.Symbol.Value = enumCurveSymbols.tcOct
         tData = tCurve.Data        'Datenobjekt vom Trend-Objekt ausgelesen
         '
         'Öffnungsbereich einstellen:
@@ -817,7 +817,7 @@ Public Class CfrmCurve
         Dim r As New Random()
         m_Trend.Curves = 20
         m_Trend.YScales = 20
-        m_Trend.CurveButtons = enumCurveButtons.tvcbAllValues
+        m_Trend.CurveButtons = enumCurveButtons.cbScale
         ' Each of the 20 curves is bound to its own Y scale with the same index.
         For nI As Integer = 0 To 19
             Dim tCurve As CTVCurve = m_Trend.GetCurve(CShort(nI))

@@ -205,14 +205,14 @@ Partial Class CfrmMainNew
         '
         Me.TrendViewer1.AutoScaleGrid = True
         Me.TrendViewer1.AutoScaleVisibility = False
-        Me.TrendViewer1.CurveButtons = TrendViewer3.Net20.enumCurveButtons.TVCRVBTN_None
+        Me.TrendViewer1.CurveButtons = TrendViewer3.Net20.enumCurveButtons.cbNone
         Me.TrendViewer1.Curves = 10
         Me.TrendViewer1.DataWindows = True
         Me.TrendViewer1.DockingScales = False
         Me.TrendViewer1.FixedFont = False
         Me.TrendViewer1.FontScaleFactor = 1.0R
         Me.TrendViewer1.HorizontalScText = False
-        Me.TrendViewer1.HorizontalScTextAlign = TrendViewer3.Net20.enumHorAlign.HA_Left
+        Me.TrendViewer1.HorizontalScTextAlign = TrendViewer3.Net20.enumTextAlign.taLeft
         Me.TrendViewer1.Interactive = True
         Me.TrendViewer1.Location = New System.Drawing.Point(2, 12)
         Me.TrendViewer1.LockUpdate = False
@@ -228,7 +228,7 @@ Partial Class CfrmMainNew
         Me.TrendViewer1.ScaleSizeButton = True
         Me.TrendViewer1.ScaleWidthFactor = 1.0R
         Me.TrendViewer1.Size = New System.Drawing.Size(655, 421)
-        Me.TrendViewer1.StripChartsStyle = TrendViewer3.Net20.enumStripChartsStyle.TVSCS_OneTrend
+        Me.TrendViewer1.StripChartsStyle = TrendViewer3.Net20.enumStripChartsStyle.scNoStripCharts
         Me.TrendViewer1.TabIndex = 30
         Me.TrendViewer1.TrendAuxLinesCount = CType(3, Short)
         Me.TrendViewer1.TrendAuxLinesStart = CType(25, Short)
@@ -236,7 +236,7 @@ Partial Class CfrmMainNew
         Me.TrendViewer1.TrendBackColor = System.Drawing.Color.FromArgb(CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer))
         Me.TrendViewer1.TrendPicture = Nothing
         Me.TrendViewer1.YScales = 10
-        Me.TrendViewer1.Zoom = TrendViewer3.Net20.enumTrendZoom.TVZOOM_ARBITRARY
+        Me.TrendViewer1.Zoom = TrendViewer3.Net20.enumTrendZoom.tzZoom
         '
         'CfrmMainNew
         '

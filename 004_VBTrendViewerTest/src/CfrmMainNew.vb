@@ -31,7 +31,7 @@ Public Class CfrmMainNew
         Dim curve As TrendViewer3.Net20.CTVCurve
         curve = TrendViewer1.GetCurve(curveId)
         Dim bin As Boolean = False
-        If (TrendViewer3.Net20.enumCurveTypes.enumCurveTypes_Binary = curve.TypeTrendCurve) Then
+        If (TrendViewer3.Net20.enumCurveTypes.tcBinary = curve.TypeTrendCurve) Then
             bin = True
         Else
             bin = False
@@ -163,7 +163,7 @@ Public Class CfrmMainNew
         ' Printing runs with LockUpdate on. Afterwards LockUpdate is always False, whatever it was
         ' before, and the LockUpdate button colour is not refreshed.
         TrendViewer1.LockUpdate = True
-        TrendViewer1.PrintTrend(doc, 0, 0, 800, 1000, False, TrendViewer3.Net20.enumPrintLegendStyles.TVPRTLG_All)
+        TrendViewer1.PrintTrend(doc, 0, 0, 800, 1000, False, TrendViewer3.Net20.enumPrintLegendStyles.plBottom)
         TrendViewer1.LockUpdate = False
     End Sub
 

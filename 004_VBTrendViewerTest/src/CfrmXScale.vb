@@ -44,7 +44,7 @@ Public Class CfrmXScale
 
         ' Time scales hold their values as OLE Automation dates: whole days, with the time of day
         ' as the fraction, so .5 is noon. Other scales use the helper's format string.
-        If enType = enumScaleTypes.TimeScale Then
+        If enType = enumScaleTypes.tsTime Then
             Dim dtMin As Date = Date.FromOADate(minVal)
             Dim dtMax As Date = Date.FromOADate(maxVal)
             ' The Date becomes text in the current culture's format, which is the format
@@ -90,7 +90,7 @@ Public Class CfrmXScale
             maxVal = .DataMax
         End With
 
-        If enType = enumScaleTypes.TimeScale Then
+        If enType = enumScaleTypes.tsTime Then
             Dim dtMin As Date = Date.FromOADate(minVal)
             Dim dtMax As Date = Date.FromOADate(maxVal)
             Me.txtXDataMin.Text = dtMin
@@ -131,7 +131,7 @@ Public Class CfrmXScale
             maxVal = .Max
         End With
 
-        If enType = enumScaleTypes.TimeScale Then
+        If enType = enumScaleTypes.tsTime Then
             Dim dtMin As Date = Date.FromOADate(minVal)
             Dim dtMax As Date = Date.FromOADate(maxVal)
             Me.txtXMin.Text = dtMin
@@ -210,7 +210,7 @@ Public Class CfrmXScale
 
         ' All four boxes are parsed before any range value is assigned. Text that fails to parse
         ' throws before the scale is partly changed.
-        If selScale.Type = enumScaleTypes.TimeScale Then
+        If selScale.Type = enumScaleTypes.tsTime Then
             Dim dtMin As Date = Date.Parse(Me.txtXCurMin.Text)
             Dim dtMax As Date = Date.Parse(Me.txtXCurMax.Text)
 
