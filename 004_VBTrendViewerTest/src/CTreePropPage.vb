@@ -315,12 +315,9 @@ Public Class CTreePropPage
         Dim i As Integer
         Dim Node As TreeNode
         If m_ScaleCount <> yScaleCount Then
-            'Delete from all curve(include curves) and YScales
-            'Not Modify the index of yScales, so remove first,
-            'delete from the end node
-            For i = m_ScaleCurveCount To m_YScaleStart + 1 Step -1
-                m_TreeView.Nodes.RemoveAt(i)
-            Next i
+            'Delete all YScales and the Curves folder with its curves
+            m_NodeYScale.Nodes.Clear()
+            If Not m_NodeCurves Is Nothing Then m_NodeCurves.Parent.Remove()
 
             'Add yScale
             For i = 1 To yScaleCount
@@ -343,9 +340,7 @@ Public Class CTreePropPage
 
         Else
             ' Delete from all curves
-            For i = m_ScaleCurveCount To m_ScaleCurveCount - m_CurveCount + 1 Step -1
-                m_TreeView.Nodes.RemoveAt(i)
-            Next i
+            m_NodeCurves.Nodes.Clear()
         End If
 
         'Add Curve
