@@ -396,27 +396,27 @@ namespace TrendViewer3.Net20
             iPos = pTrendArray.GetXDataCount() - 1;
 
           // Constructs
-          System.Collections.ArrayList dataArray = null;
-          System.Collections.ArrayList getValues2 = null;
-          System.Collections.ArrayList getValuesQualCod = null;
+          System.Collections.ArrayList dataArray = new System.Collections.ArrayList();
+          System.Collections.ArrayList getValues2 = new System.Collections.ArrayList();
+          System.Collections.ArrayList getValuesQualCod = new System.Collections.ArrayList();
           // X1
           double x1 = 0;
           pTrendArray.GetXData(iPos-1, ref dataArray, 1, false);
           if (dataArray != null)
-            x1 = (double)dataArray[0];
+            ((CVariantValue<double>)dataArray[0]).GetConvertValue(ref x1);
           double y1 = 0;
           pTrendArray.GetYData(iPos-1, ref getValues2, ref getValuesQualCod, false, 1, false);
           if(getValues2 != null)
-            y1 = (double)getValues2[0];
+            ((CVariantValue<double>)getValues2[0]).GetConvertValue(ref y1);
           // X2
           double x2 = 0;
           pTrendArray.GetXData(iPos, ref dataArray, 1, false);
           if (dataArray != null)
-            x2 = (double)dataArray[0];
+            ((CVariantValue<double>)dataArray[1]).GetConvertValue(ref x2);
           double y2 = 0;
           pTrendArray.GetYData(iPos, ref getValues2, ref getValuesQualCod, false, 1, false);
           if (getValues2 != null)
-            y2 = (double)getValues2[0];
+            ((CVariantValue<double>)getValues2[1]).GetConvertValue(ref y2);
 
           if (x1 == x2)
           {
