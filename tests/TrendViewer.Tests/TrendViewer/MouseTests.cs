@@ -171,6 +171,25 @@ namespace TrendViewer.Tests.TrendViewer
         }
 
         [Fact]
+        public void TooltipsShowTheValuesUnderTheMouse()
+        {
+            var tv = TestViewer.Show();
+            tv.LoadLine();
+            tv.GetYScale(0).Text = "Pressure";
+            tv.GetCurve(0).GetObject().SetMoveable((short)CCurveData.eCurveMove.mcAll);   // curves are hit only when moveable
+            var tip = (LANTAVIA.Libraries.TrendLib.CTooltip)typeof(CTrendView).GetField("m_Tooltip", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(tv.View);
+            tv.Move(tv.Screen(0, 0).X - 6, tv.Screen(5, 5).Y, MouseButtons.None);
+            tv.Snapshot();
+            Assert.Contains("Data max\t :9", tip.GetToolTip(tv));
+            tv.Move(tv.Screen(5, 5).X, tv.Screen(5, 5).Y, MouseButtons.None);
+            tv.Snapshot();
+            Assert.Equal("Pressure", tip.GetToolTip(tv));
+            Assert.True(tip.Active);
+            tv.Move(tv.Screen(8, 2).X, tv.Screen(8, 2).Y, MouseButtons.None);
+            Assert.False(tip.Active);
+        }
+
+        [Fact]
         public void CursorFollowsTheRegionAndCanBeReplaced()
         {
             var tv = TestViewer.Show();
