@@ -4,7 +4,8 @@ Imports C1.Win.C1FlexGrid.Classic
 ''' <summary>
 ''' Base of the property pages: holds the grid and its editing. A page row has the columns empty,
 ''' name, value, type code, spare and description; the type code in column 3 picks the editor of
-''' the value: 0 free text, 1 a list of choices, 2 a colour, 3 a font. Subtotal rows only group.
+''' the value: 0 free text, 1 a list of choices, 2 a colour, 3 a font. Subtotal rows only group and
+''' have no type code. The pages share one grid, so what a row needs is kept in the grid.
 ''' </summary>
 Public MustInherit Class CFxPage
 
@@ -20,10 +21,6 @@ Public MustInherit Class CFxPage
     Private Const cTypeList As Integer = 1
     Private Const cTypeColor As Integer = 2
     Private Const cTypeFont As Integer = 3
-
-    ''' <summary>Per row: the choice list, or the colour of a colour or font row.</summary>
-    Private m_RowInformation As New Dictionary(Of Integer, Object)
-    Private m_Subtotals As New List(Of Integer)
 
 #End Region
 
@@ -65,8 +62,6 @@ Public MustInherit Class CFxPage
     ''' </summary>
     Public Function InitPropPage() As Boolean
         Try
-            m_RowInformation.Clear()
-            m_Subtotals.Clear()
             m_VsFlex.Rows = 1
             m_VsFlex.TextMatrix(0, cColName) = "Property"
             m_VsFlex.TextMatrix(0, cColValue) = "Value"
@@ -80,12 +75,15 @@ Public MustInherit Class CFxPage
         m_VsFlex.Styles("DateTime").Format = dateTime.GetDateTimeFormat()
     End Sub
 
+    ''' <summary>
+    ''' Keeps with the row its choice list, or the colour of a colour or font row.
+    ''' </summary>
     Protected Sub SetRowInformation(ByVal row As Long, ByVal information As String)
-        m_RowInformation(row) = information
+        m_VsFlex.RowData(row) = information
     End Sub
 
     Protected Sub SetRowInformation(ByVal row As Long, ByVal information As Integer)
-        m_RowInformation(row) = information
+        m_VsFlex.RowData(row) = information
     End Sub
 
     ''' <summary>
@@ -93,7 +91,6 @@ Public MustInherit Class CFxPage
     ''' </summary>
     Protected Sub AddCustomSubtotal(ByVal text As String, ByVal backColor As Color, ByVal row As Integer, ByVal level As Integer)
         m_VsFlex.AddItem(vbTab & text, row)
-        m_Subtotals.Add(row)
         Dim style As New CellStyle
         style.BackColor = backColor
         For col As Integer = 0 To cColValue
@@ -120,7 +117,8 @@ Public MustInherit Class CFxPage
 #Region "Grid Events"
 
     Private Function RowType(ByVal row As Integer) As Integer
-        If row < 1 Or m_Subtotals.Contains(row) Then Return -1
+        If row < 1 Then Return -1
+        If m_VsFlex.TextMatrix(row, cColType) = String.Empty Then Return -1
         Return CInt(Val(m_VsFlex.TextMatrix(row, cColType)))
     End Function
 
@@ -132,8 +130,8 @@ Public MustInherit Class CFxPage
         Dim type As Integer = RowType(Row)
         If Col <> cColValue Or type < 0 Then
             m_VsFlex.ComboList = Nothing
-        ElseIf type = cTypeList And m_RowInformation.ContainsKey(Row) Then
-            m_VsFlex.ComboList = CStr(m_RowInformation(Row))
+        ElseIf type = cTypeList And TypeOf m_VsFlex.RowData(Row) Is String Then
+            m_VsFlex.ComboList = CStr(m_VsFlex.RowData(Row))
         ElseIf type = cTypeColor Or type = cTypeFont Then
             m_VsFlex.ComboList = "..."
         Else
@@ -146,8 +144,8 @@ Public MustInherit Class CFxPage
     ''' </summary>
     Protected Sub VSFlexCtrlDblClick()
         Dim row As Integer = m_VsFlex.RowSel
-        If m_VsFlex.ColSel <> cColValue Or RowType(row) <> cTypeList Or Not m_RowInformation.ContainsKey(row) Then Exit Sub
-        Dim choices() As String = Split(CStr(m_RowInformation(row)), "|")
+        If m_VsFlex.ColSel <> cColValue Or RowType(row) <> cTypeList Or Not TypeOf m_VsFlex.RowData(row) Is String Then Exit Sub
+        Dim choices() As String = Split(CStr(m_VsFlex.RowData(row)), "|")
         Dim index As Integer = Array.IndexOf(choices, m_VsFlex.TextMatrix(row, cColValue))
         m_VsFlex.TextMatrix(row, cColValue) = choices((index + 1) Mod choices.Length)
     End Sub

@@ -54,6 +54,23 @@ namespace C1.Win.C1FlexGrid.Classic
         }
     }
 
+    public class RowDataAccess
+    {
+        private readonly DataGridView m_Grid;
+
+        internal RowDataAccess(DataGridView grid)
+        {
+            m_Grid = grid;
+        }
+
+        /// <summary>The data a program keeps with a row.</summary>
+        public object this[int row]
+        {
+            get { return m_Grid.Rows[row].Tag; }
+            set { m_Grid.Rows[row].Tag = value; }
+        }
+    }
+
     public class ColWidthAccess
     {
         private readonly DataGridView m_Grid;
@@ -98,6 +115,7 @@ namespace C1.Win.C1FlexGrid.Classic
             TextMatrix = new CellMatrix(this);
             ValueMatrix = new ValueMatrixAccess(this);
             ColWidth = new ColWidthAccess(Grid);
+            RowData = new RowDataAccess(Grid);
             Styles = new CellStyleCollection();
             Rows = 1;
         }
@@ -105,6 +123,7 @@ namespace C1.Win.C1FlexGrid.Classic
         public CellMatrix TextMatrix { get; private set; }
         public ValueMatrixAccess ValueMatrix { get; private set; }
         public ColWidthAccess ColWidth { get; private set; }
+        public RowDataAccess RowData { get; private set; }
         public CellStyleCollection Styles { get; private set; }
 
         /// <summary>"count,fixed,..." as the designer writes it: the number of columns comes first.</summary>

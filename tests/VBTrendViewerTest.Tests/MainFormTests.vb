@@ -6,7 +6,7 @@ Imports Xunit
 Public Class MainFormTests
 
     ' Answers the next modal dialog the program opens: the handler gets the dialog's form.
-    Private Shared Sub AnswerNextDialog(answer As Action(Of Form))
+    Friend Shared Sub AnswerNextDialog(answer As Action(Of Form))
         Dim open As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()

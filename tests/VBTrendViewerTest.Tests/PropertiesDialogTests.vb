@@ -104,6 +104,32 @@ Public Class PropertiesDialogTests
     End Sub
 
     <Fact>
+    Public Sub CellButtonsOpenTheColourAndFontDialogs()
+        Dim tv As TrendViewer = Nothing
+        Dim dialog = Open(tv)
+        Dim g = Grid(dialog)
+        Dim cells = CType(g.Controls(0), DataGridView)
+        Dim opened As New List(Of String)
+        For Each name In {"BackColor", "Name"}
+            If name = "Name" Then ClickNode(dialog, "Configuration Properties\Scales\General")
+            Dim row = RowOf(g, name)
+            MainFormTests.AnswerNextDialog(Sub(shown)
+                                               opened.Add(shown.GetType().Name)
+                                               CType(shown.AcceptButton, Button).PerformClick()
+                                           End Sub)
+            cells.CurrentCell = cells(2, row)
+            cells.BeginEdit(True)
+            Dim until = Now.AddSeconds(5)
+            While opened.Count = 0 Or (name = "Name" And opened.Count = 1)
+                Application.DoEvents()
+                If Now > until Then Exit While
+            End While
+        Next
+        Assert.Equal(2, opened.Count)
+        Assert.Equal(tv.Font.Name, g.TextMatrix(RowOf(g, "Name"), 2))
+    End Sub
+
+    <Fact>
     Public Sub CurveCountChangeRebuildsTheTree()
         Dim tv As TrendViewer = Nothing
         Dim dialog = Open(tv)
