@@ -219,7 +219,7 @@ namespace C1.Win.C1FlexGrid
             {
                 e.Cancel = true;
                 if (CellButtonClick != null)
-                    BeginInvoke((Action)(() => CellButtonClick(this, new RowColEventArgs(e.RowIndex, e.ColumnIndex))));
+                    CellButtonClick(this, new RowColEventArgs(e.RowIndex, e.ColumnIndex));
             }
             else if (ComboList.Length > 0)
             {

@@ -3,6 +3,7 @@ Imports Xunit
 
 ' CfrmCurve and CfrmLineState on the main form's chart.
 Public Class CurveDialogTests
+    Inherits ProgramFixture
 
     Private Shared Function OpenCurveDialog(ByRef tv As TrendViewer) As VBTrendViewerTest.CfrmCurve
         Dim main = ProgramFixture.ShowMain()

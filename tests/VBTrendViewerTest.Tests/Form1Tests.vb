@@ -2,6 +2,7 @@ Imports Xunit
 
 ' WindowsApplication1 (005): the tag demo, driven through its form as a user would.
 Public Class Form1Tests
+    Inherits ProgramFixture
 
     Private Shared Function Control(form As Form, name As String) As Control
         Return form.Controls(name)

@@ -4,9 +4,12 @@ Imports Xunit
 
 ' The main form of the test program and the windows it opens itself.
 Public Class MainFormTests
+    Inherits ProgramFixture
 
     ' Answers the next modal dialog the program opens: the handler gets the dialog's form.
     Friend Shared Sub AnswerNextDialog(answer As Action(Of Form))
+        ' what an earlier dialog left in the queue must not end the next one
+        Application.DoEvents()
         Dim open As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()

@@ -1,8 +1,15 @@
 Imports TrendViewer3.Net20
 
 ' The test program's main form, shown, with its chart; controls are found by name as a user
-' finds them on the screen.
+' finds them on the screen. Each test disposes the forms it opened.
 Public Class ProgramFixture
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
+    End Sub
 
     Public Shared Function Find(Of T As Control)(parent As Control, name As String) As T
         Return CType(parent.Controls.Find(name, True)(0), T)

@@ -5,6 +5,7 @@ Imports Xunit
 
 ' CfrmProperties: the tree of pages and the grid, on the main form's chart.
 Public Class PropertiesDialogTests
+    Inherits ProgramFixture
 
     Private Shared Function Open(ByRef tv As TrendViewer) As VBTrendViewerTest.CfrmProperties
         Dim main = ProgramFixture.ShowMain()
@@ -119,11 +120,6 @@ Public Class PropertiesDialogTests
                                            End Sub)
             cells.CurrentCell = cells(2, row)
             cells.BeginEdit(True)
-            Dim until = Now.AddSeconds(5)
-            While opened.Count = 0 Or (name = "Name" And opened.Count = 1)
-                Application.DoEvents()
-                If Now > until Then Exit While
-            End While
         Next
         Assert.Equal(2, opened.Count)
         Assert.Equal(tv.Font.Name, g.TextMatrix(RowOf(g, "Name"), 2))

@@ -3,6 +3,7 @@ Imports Xunit
 
 ' CfrmXScale and CfrmYScale on the main form's chart.
 Public Class ScaleDialogTests
+    Inherits ProgramFixture
 
     <Fact>
     Public Sub XScaleDialogShowsAndSetsTheRanges()

@@ -6,8 +6,13 @@ using Xunit;
 namespace TrendViewer.Tests.TrendViewer
 {
     // The control's interaction: mouse events sent to the control as the form would send them.
-    public class MouseTests
+    public class MouseTests : System.IDisposable
     {
+        public void Dispose()
+        {
+            TestViewer.CloseAll();
+        }
+
         [Fact]
         public void DraggingAScaleScrollsAndStretchesItsRange()
         {

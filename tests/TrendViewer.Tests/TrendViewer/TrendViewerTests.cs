@@ -15,8 +15,13 @@ namespace TrendViewer.Tests.TrendViewer
     }
 
     // The control's core (CTrendView) through the public API of TrendViewer.
-    public class TrendViewerTests
+    public class TrendViewerTests : System.IDisposable
     {
+        public void Dispose()
+        {
+            TestViewer.CloseAll();
+        }
+
         private static Rectangle CurveArea(TestViewer tv)
         {
             int l = 0, t = 0, w = 0, h = 0;

@@ -1,5 +1,6 @@
 using System;
 using System.Drawing;
+using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using TrendViewer3.Net20;
@@ -22,6 +23,12 @@ namespace TrendViewer.Tests.TrendViewer
             tv.Host.Show();
             tv.Invalidated += (s, e) => tv.Invalidations++;
             return tv;
+        }
+
+        public static void CloseAll()
+        {
+            foreach (Form form in new System.Collections.Generic.List<Form>(Application.OpenForms.Cast<Form>()))
+                form.Dispose();
         }
 
         public Bitmap Snapshot()
