@@ -83,6 +83,17 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub ScalesShowTheirEmbeddedCursor()
+        Dim main = ProgramFixture.ShowMain()
+        Dim tv = ProgramFixture.Chart(main)
+        Dim x As Integer, y As Integer, other As Integer
+        tv.GetYScale(0).CalculatePoint(50, other, y)
+        tv.GetXScale(0).CalculatePoint(tv.GetXScale(0).Range.ActualMin, x, other)
+        GetType(Control).GetMethod("OnMouseMove", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tv, New Object() {New MouseEventArgs(MouseButtons.None, 0, x - 8, y, 0)})
+        Assert.NotSame(Cursors.Default, tv.Cursor)
+    End Sub
+
+    <Fact>
     Public Sub RulerWindowListsTheCurvesAndFollowsTheRuler()
         Dim main = ProgramFixture.ShowMain()
         Dim tv = ProgramFixture.Chart(main)
