@@ -142,13 +142,7 @@ namespace C1.Win.C1FlexGrid.Classic
         public int Rows
         {
             get { return Grid.Rows.Count; }
-            set
-            {
-                while (Grid.Rows.Count > value)
-                    Grid.Rows.RemoveAt(Grid.Rows.Count - 1);
-                while (Grid.Rows.Count < value)
-                    Grid.Rows.Add();
-            }
+            set { SetRowCount(value); }
         }
 
         public int RowSel
@@ -183,21 +177,16 @@ namespace C1.Win.C1FlexGrid.Classic
         /// <summary>Adds a row; the text holds the cells of the row separated by tabs.</summary>
         public void AddItem(string item)
         {
-            int row = Grid.Rows.Add();
-            string[] cells = item.Split('\t');
-            for (int col = 0; col < cells.Length && col < Grid.Columns.Count; col++)
-                Grid[col, row].Value = cells[col];
+            AddItem(item, Grid.Rows.Count);
         }
 
         /// <summary>Adds a row at the given index.</summary>
         public void AddItem(string item, int row)
         {
             if (row >= Grid.Rows.Count)
-            {
-                AddItem(item);
-                return;
-            }
-            Grid.Rows.Insert(row, 1);
+                row = Grid.Rows.Add();
+            else
+                Grid.Rows.Insert(row, 1);
             string[] cells = item.Split('\t');
             for (int col = 0; col < cells.Length && col < Grid.Columns.Count; col++)
                 Grid[col, row].Value = cells[col];
