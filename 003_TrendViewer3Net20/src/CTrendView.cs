@@ -1128,10 +1128,11 @@ namespace TrendViewer3.Net20
 
             CRectEx cr = m_pRegionizer.GetCurveRegion();
             bool rotated = GetRotated();
-            if (m_pRuler.HitTest(point, cr) != -1 || m_pCrosshair.HitTest(point, cr) != -1)
+            CLegendView legend = (m_pRuler.HitTest(point, cr) != -1) ? m_pRuler
+                : (m_pCrosshair.HitTest(point, cr) != -1) ? (CLegendView)m_pCrosshair : null;
+            if (legend != null)
             {
                 ClearCurveTooltip();
-                CLegendView legend = (m_pRuler.HitTest(point, cr) != -1) ? (CLegendView)m_pRuler : m_pCrosshair;
                 bool horiz = legend.GetViewType() == enumRulerStyle.rsHorizontalRuler;
                 m_CurCursor = (horiz != rotated) ? enumMouseCursor.mcRulerHoriz : enumMouseCursor.mcRulerVert;
                 return;
