@@ -189,6 +189,11 @@ namespace LANTAVIA.Libraries.TrendLib
             int srcPos = m_CyclePos;
             int itemSize = m_CyclePos;
 
+            // Ring drehen: der älteste Wert steht danach an Position 0
+            srcPos = ((srcPos % nbuf) + nbuf) % nbuf;
+            ArrayList head = new ArrayList(m_pArrayList.GetRange(0, srcPos));
+            m_pArrayList.RemoveRange(0, srcPos);
+            m_pArrayList.InsertRange(nbuf - srcPos, head);
             m_CyclePos = 0;
         }
 
@@ -1245,6 +1250,12 @@ namespace LANTAVIA.Libraries.TrendLib
             if (IsCycle() || pos < 0 || pos + count > m_Bound)
             { // Gegenüberstellung Arry-Cyclus
                 return;
+            }
+            // die count Werte ab pos an den Anfang holen
+            m_pArrayList.RemoveRange(0, Math.Min(pos, m_pArrayList.Count));
+            if (m_pArrayList.Count > count)
+            {
+                m_pArrayList.RemoveRange(count, m_pArrayList.Count - count);
             }
             m_Count = count;
             m_CyclePos = 0;

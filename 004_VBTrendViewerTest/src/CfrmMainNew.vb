@@ -72,6 +72,7 @@ Public Class CfrmMainNew
         m_TestFunc = New CTestFunc()
         Me.BackColor = TrendViewer1.BackColor
         UpdateDlg()
+        CfrmMain_Resize(Me, EventArgs.Empty)
 
     End Sub
 

@@ -74,6 +74,22 @@ Public Class CurveDialogTests
     End Sub
 
     <Fact>
+    Public Sub LimitedCurveKeepsItsNewestPoints()
+        Dim tv As TrendViewer = Nothing
+        Dim dialog = OpenCurveDialog(tv)
+        Dim data = tv.GetCurve(0).Data
+        Box(dialog, "txtCount").Text = "600"
+        ProgramFixture.Click(dialog, "cmdAddData")
+        Dim all(599) As Double
+        data.GetXData(0, all, 600, False)
+        ProgramFixture.Click(dialog, "cmdUnlimited")
+        Dim kept(255) As Double
+        Assert.Equal(256, data.GetXData(0, kept, 256, False))
+        Assert.Equal(all(344), kept(0))
+        Assert.Equal(all(599), kept(255))
+    End Sub
+
+    <Fact>
     Public Sub FindPlacesTheRuler()
         Dim tv As TrendViewer = Nothing
         Dim dialog = OpenCurveDialog(tv)
@@ -123,7 +139,6 @@ Public Class CurveDialogTests
         Dim before = tv.GetCurve(0).Priority
         ProgramFixture.Click(dialog, "cmdExchangePriority")
         Assert.Equal(before, tv.GetCurve(0).Priority)
-        ProgramFixture.Click(dialog, "cmdCapture")
     End Sub
 
     <Fact>

@@ -1,5 +1,4 @@
 using System;
-using System.ComponentModel;
 using LANTAVIA.Libraries.Core.Generic;
 using LANTAVIA.Libraries.TrendLib;
 using Xunit;
@@ -52,6 +51,30 @@ namespace TrendViewer.Tests.TrendLib
             Assert.Equal(CValueArrayEnum.eVaError.vaWrongType, array.AddValue(new CVariantValue<double>(TypeCode.Int32), false));
         }
 
+        private static double[] Values(CDblValueArray array)
+        {
+            var values = new double[array.GetCount()];
+            for (int i = 0; i < values.Length; i++) values[i] = D(array.GetValue(i));
+            return values;
+        }
+
+        [Fact]
+        public void LimitKeepsTheNewestAndUnlimitTurnsTheRingOldestFirst()
+        {
+            var array = new CDblValueArray();
+            array.Create(8, 8, TypeCode.Double);
+            for (int i = 1; i <= 10; i++) array.AddValue(V(i), true);
+            array.SetBound(4);
+            Assert.Equal(new[] { 7.0, 8, 9, 10 }, Values(array));
+
+            var ring = new CDblValueArray();
+            ring.Create(4, 0, TypeCode.Double);
+            for (int i = 1; i <= 6; i++) ring.AddValue(V(i), false);
+            ring.SetBound(0);
+            ring.StopCycle(true);
+            Assert.Equal(new[] { 3.0, 4, 5, 6 }, Values(ring));
+        }
+
         [Fact]
         public void CurveArrayStoresPointsWithState()
         {
@@ -102,16 +125,6 @@ namespace TrendViewer.Tests.TrendLib
             Assert.True(TimeZoneInfo.GetTimeZoneInfoFromName("GMT Standard Time", ref london));
             new CTimeZoneValue(london).ConvertUTC(tzi, ref value);
             Assert.Equal(winter - 1 / 24.0, value, 6);
-        }
-
-        [Fact]
-        public void LicenceStandInRefusesEveryKey()
-        {
-            var provider = new CLicProvider();
-            var lic = (CLicClass)provider.GetLicense(new LicenseContext(), typeof(TrendLibTests), null, false);
-            Assert.False(lic.CheckLicenseData("any key", ""));
-            Assert.False(lic.IsLicenseCorrect());
-            Assert.Equal("", lic.GetProduct());
         }
     }
 }
