@@ -362,6 +362,10 @@ namespace LANTAVIA.Libraries.TrendLib
           if (pos == -1) 
           {
             pos = m_pXValues.FindGreaterEqual(0, xValue);
+            if (pos > 0)
+            {
+              pos--;  // the segment starts at the point before
+            }
           }
           CVariantValue<double> x1Value = new CVariantValue<double>(TypeCode.Double);
           CVariantValue<double> x2Value = new CVariantValue<double>(TypeCode.Double);

@@ -675,7 +675,7 @@ namespace LANTAVIA.Libraries.TrendLib
                     maxpos = testpos - 1;
                     continue;
                 }
-                if ((testpos + 1) >= count) return testpos;
+                if ((testpos + 1) >= (pos + count)) return testpos;
                 GetValue(testpos + 1, ref testval);
                 if (testval > value) return testpos;
                 minpos = testpos + 1;

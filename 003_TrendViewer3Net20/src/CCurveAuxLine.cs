@@ -51,6 +51,9 @@ namespace TrendViewer3.Net20
 				temp = m_Value[index];
 				m_Value[index] = m_Value[index + 1];
 				m_Value[index + 1] = temp;
+				bool visible = GetVisible(index);
+				SetVisible(index, GetVisible(index + 1));
+				SetVisible(index + 1, visible);
 			}
 		}
 		private void CalcPosition(CCurveProjection pProjection)

@@ -548,9 +548,9 @@ namespace TrendViewer3.Net20
 
             // warning, if a point is in the scale region but outside of the
             // curve region, we must check for the limits also
-            if (region.GetRotated())
+            if (region.GetRotated() == region.GetVertical()) // the scale runs along X
             {
-                if (point.Y < region.Top || point.Y > region.Bottom)
+                if (point.X < region.Left || point.X > region.Right)
                 {
                     bret = false;
                 }

@@ -249,7 +249,7 @@ namespace TrendViewer3.Net20
         public override void SetValue(enumCurveSymbols newValue)
         {
             if ((int) newValue <= -1) m_SymbolId = enumCurveSymbols.tcInvalid;
-            else if ((int) newValue >= 11) m_SymbolId = enumCurveSymbols.tcOctCross;
+            else if ((int) newValue > 11) m_SymbolId = enumCurveSymbols.tcOctCross;
             else m_SymbolId = newValue;
         }
 

@@ -120,6 +120,7 @@ Public Class MainFormTests
         Mouse(tv, "OnMouseUp", x5, y)
         Dim cells = CType(grid.Controls(0), DataGridView)
         Assert.Equal(11, cells.Rows.Count)
+        Assert.Equal(5.0, CDbl(cells(2, 1).Value), 0)
         Assert.Equal(50.0, CDbl(cells(3, 1).Value), 0)
     End Sub
 

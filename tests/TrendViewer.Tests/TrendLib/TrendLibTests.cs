@@ -51,6 +51,16 @@ namespace TrendViewer.Tests.TrendLib
             Assert.Equal(CValueArrayEnum.eVaError.vaWrongType, array.AddValue(new CVariantValue<double>(TypeCode.Int32), false));
         }
 
+        [Fact]
+        public void FindLessFromAStartAboveZero()
+        {
+            var array = new CDblValueArray();
+            array.Create(16, 16, TypeCode.Double);
+            for (int i = 1; i <= 10; i++) array.AddValue(V(i), true);
+            Assert.Equal(8, array.FindLess(5, V(9.5)));
+            Assert.Equal(6, array.FindLess(5, V(7.5)));
+        }
+
         private static double[] Values(CDblValueArray array)
         {
             var values = new double[array.GetCount()];
@@ -86,9 +96,11 @@ namespace TrendViewer.Tests.TrendLib
             Assert.Equal(CValueArrayEnum.eVaError.vaNoError, curve.GetValue(1, ref point));
             Assert.Equal(2.0, D(point.GetX));
             Assert.Equal(20.0, D(point.GetY));
+            curve.AddValue(V(3), V(15), new CVariantValue<int>(TypeCode.Empty));
+            curve.AddValue(V(4), V(40), new CVariantValue<int>(TypeCode.Empty));
             var y = new CVariantValue<double>(TypeCode.Double);
-            Assert.True(curve.GetInterpolateYValue(V(1.5), ref y));
-            Assert.Equal(15.0, D(y));
+            Assert.True(curve.GetInterpolateYValue(V(2.5), ref y));
+            Assert.Equal(17.5, D(y));
         }
 
         [Fact]

@@ -98,6 +98,40 @@ namespace TrendViewer.Tests.TrendViewer
         }
 
         [Fact]
+        public void ScalesAnswerInRangeInsideTheCurveArea()
+        {
+            var tv = TestViewer.Show();
+            tv.LoadLine();
+            double value = 0;
+            Point inside = tv.Screen(4, 6);
+            Assert.True(tv.GetXScale(0).CalculateValue(inside.X, inside.Y, ref value));
+            Assert.Equal(4, value, 0);
+            Assert.True(tv.GetYScale(0).CalculateValue(inside.X, inside.Y, ref value));
+            Assert.Equal(6, value, 0);
+            Point left = tv.Screen(-1, 6), above = tv.Screen(4, 11);
+            Assert.False(tv.GetXScale(0).CalculateValue(left.X, left.Y, ref value));
+            Assert.False(tv.GetYScale(0).CalculateValue(above.X, above.Y, ref value));
+        }
+
+        [Fact]
+        public void CurveKeepsTheLastSymbolAndALoneAuxLine()
+        {
+            var tv = TestViewer.Show();
+            tv.LoadLine();
+            tv.GetCurve(0).Symbol.Value = enumCurveSymbols.tcOctX;
+            Assert.Equal(enumCurveSymbols.tcOctX, tv.GetCurve(0).Symbol.Value);
+            var curve = tv.GetCurve(0);
+            curve.AuxLineStyle.Color = Color.Red;
+            curve.SetAuxVisible(enumCurveAuxLine.crvAuxLineFirst, true);
+            curve.SetAuxValue(enumCurveAuxLine.crvAuxLineFirst, 8);
+            var bmp = tv.Snapshot();
+            var shown = curve.GetAuxVisible(enumCurveAuxLine.crvAuxLineFirst) ? enumCurveAuxLine.crvAuxLineFirst : enumCurveAuxLine.crvAuxLineSecond;
+            Assert.Equal(8, curve.GetAuxValue(shown));
+            Assert.NotEqual(curve.GetAuxVisible(enumCurveAuxLine.crvAuxLineFirst), curve.GetAuxVisible(enumCurveAuxLine.crvAuxLineSecond));
+            Assert.True(TestViewer.CountColor(bmp, Color.Red, new Rectangle(0, tv.Screen(0, 8).Y - 1, tv.Width, 3)) > 50);
+        }
+
+        [Fact]
         public void PrintsTheChartWithItsLegend()
         {
             var tv = TestViewer.Show();
