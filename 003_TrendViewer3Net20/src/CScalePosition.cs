@@ -231,8 +231,8 @@ namespace TrendViewer3.Net20
 		// Liefert, ob eine Skale mit StripChart gezeichnet werden muss
 		internal bool IsDrawStripCharts ( )
 		{
-			return (m_StripCharts == enumStripChartsStyle.scRigthSide && m_Group == eScaleGroup.sgLeft) ||
-				(m_StripCharts == enumStripChartsStyle.scLeftSide && m_Group == eScaleGroup.sgRight) ||
+			return (m_StripCharts == enumStripChartsStyle.scLeftSide && m_Group == eScaleGroup.sgLeft) ||
+				(m_StripCharts == enumStripChartsStyle.scRigthSide && m_Group == eScaleGroup.sgRight) ||
 				m_StripCharts == enumStripChartsStyle.scBothSides;
 		}
 

@@ -83,8 +83,8 @@ namespace TrendViewer3.Net20 {
             return (keyState & cReleaseKey) > 1;  //  VK_RBUTTON
         }
 
-        internal virtual int GetCurCursor(int cursor) {
-            return (int)m_CurCursor;
+        internal override enumMouseCursor GetCurCursor(enumMouseCursor cursor) {
+            return m_CurCursor;
         }
 
         internal override uint GetDefReleaseKey() {

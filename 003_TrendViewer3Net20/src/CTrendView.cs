@@ -1025,6 +1025,7 @@ namespace TrendViewer3.Net20
         {
             if (m_ScaleHandlers.IsAttached())
             {
+                m_ScaleHandlers.CaptureCursorPreMove(ref point);   // the point held inside the plot
                 m_ScaleHandlers.Detach(nFlags, point);
             }
             if (m_LegendHandler.IsAttached())

@@ -750,6 +750,7 @@ namespace TrendViewer3.Net20
         }
         void IFireEvent.SetCursorPos(System.Drawing.Point point)
         {
+            System.Windows.Forms.Cursor.Position = PointToScreen(point);
         }
 
         /// <summary>

@@ -45,6 +45,18 @@ namespace TrendViewer.Tests.TrendViewer
             Assert.Equal(6, tv.GetXScale(0).Range.ActualMax, 0);
             Assert.Equal(2, tv.GetYScale(0).Range.ActualMin, 0);
             Assert.Equal(6, tv.GetYScale(0).Range.ActualMax, 0);
+
+            // released past the plot's bottom-right corner: the pointer is held at the corner
+            tv.LoadLine();
+            Point corner = tv.Screen(10, 0);
+            tv.Down(tv.Screen(2, 8).X, tv.Screen(2, 8).Y);
+            tv.Move(corner.X + 30, corner.Y + 30);
+            Point held = tv.PointToClient(Cursor.Position);
+            Assert.InRange(held.X, corner.X - 2, corner.X + 2);
+            Assert.InRange(held.Y, corner.Y - 2, corner.Y + 2);
+            tv.Up(corner.X + 30, corner.Y + 30);
+            Assert.Equal(10, tv.GetXScale(0).Range.ActualMax, 0);
+            Assert.Equal(0, tv.GetYScale(0).Range.ActualMin, 0);
         }
 
         [Fact]
@@ -203,6 +215,15 @@ namespace TrendViewer.Tests.TrendViewer
             Assert.Equal(enumMouseCursor.mcScaleL, tv.View.OnSetCursor());
             tv.Move(tv.Screen(8, 2).X, tv.Screen(8, 2).Y, MouseButtons.None);
             Assert.Equal(enumMouseCursor.mcDefault, tv.View.OnSetCursor());
+            // while dragging, the cursor tells the button and the place
+            tv.Down(20, tv.Screen(5, 5).Y, MouseButtons.Right);
+            tv.Move(20, tv.Screen(5, 6).Y, MouseButtons.Right);
+            Assert.Equal(enumMouseCursor.mcScaleR, tv.View.OnSetCursor());
+            tv.Up(20, tv.Screen(5, 6).Y, MouseButtons.Right);
+            tv.Down(tv.Screen(5, 5).X, tv.Screen(5, 5).Y, MouseButtons.Middle);
+            tv.Move(tv.Screen(6, 5).X, tv.Screen(6, 5).Y, MouseButtons.Middle);
+            Assert.Equal(enumMouseCursor.mcTrendB, tv.View.OnSetCursor());
+            tv.Up(tv.Screen(6, 5).X, tv.Screen(6, 5).Y, MouseButtons.Middle);
             var own = Cursors.Hand;
             Assert.True(tv.SetTrendCursor(enumMouseCursor.mcScaleL, own));
             Assert.False(tv.SetTrendCursor((enumMouseCursor)99, own));
