@@ -291,13 +291,16 @@ namespace TrendViewer3.Net20
             {
                 return;
             }
-            if (m_LastPos == null)
+            if (m_LastPos == null || m_LastPos.IsEmpty)
             {
                 double x = 0;
                 m_LastPos = new CVariantValue<double>(x);
                 pScale.CalcScaleValue(m_Center, ref m_LastPos);
             }
-            pScale.CalcScalePoint(m_LastPos, ref m_Center);
+            // the scale gives the coordinate along it, the other one stays
+            Point point = m_Center;
+            pScale.CalcScalePoint(m_LastPos, ref point);
+            if (pScale.GetPosition().IsHorizontal()) m_Center.X = point.X; else m_Center.Y = point.Y;
             if (this.GetType() == (int)lvType.lvCrosshair)
             {
                 pSubject = new CTrendObiatorData(null, eEventId.crosshairPosChanged);

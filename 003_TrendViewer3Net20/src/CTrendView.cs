@@ -1295,7 +1295,10 @@ namespace TrendViewer3.Net20
                     {
                         CVariantData d = (CVariantData)eventData;
                         m_CurveList.Update();
-                        m_pRuler.SetLastPos(pScale);
+                        if (m_pRuler.IsActive() && pScale == GetRulerScale())
+                        {   // the shown ruler keeps its value on its own scale
+                            m_pRuler.SetLastPos(pScale);
+                        }
                         if (eventData.EventId == (int)CTrendObiator.eEventId.xScActualRangeChanged)
                             m_pFireEvent.FireXScActualRangeChanged(ref pScale, d.GetValue1(), d.GetValue2());
                         else
@@ -1420,6 +1423,17 @@ namespace TrendViewer3.Net20
                     break;
             }
             return 0;
+        }
+
+        // the scale along the view's ruler: its reference scale, else the first X or Y scale across it
+        private CTrendScale GetRulerScale()
+        {
+            if (m_pRuler.GetRefScale() != null)
+            {
+                return m_pRuler.GetRefScale();
+            }
+            bool vertical = m_pRuler.GetViewType() == enumRulerStyle.rsVerticalRuler;
+            return vertical ? m_ScaleList.GetXScale(0) : m_ScaleList.GetYScale(0);
         }
 
         // a curve ruler belongs to its curve, the view's ruler to none

@@ -661,6 +661,7 @@ namespace TrendViewer3.Net20
 
             GetPosition(pScale, value, ref m_Center);
             m_ActScPosition = value;
+            m_LastPos = value.Clone();
             m_pRefScale = pScale;
             Refresh();
           }

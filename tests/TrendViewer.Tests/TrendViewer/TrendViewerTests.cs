@@ -132,6 +132,28 @@ namespace TrendViewer.Tests.TrendViewer
         }
 
         [Fact]
+        public void RulerPosChangedOnlyWhenTheShownRulerMoves()
+        {
+            var tv = TestViewer.Show();
+            tv.LoadLine();
+            var positions = new List<Point>();
+            tv.RulerPosChanged += r => { int x = 0, y = 0; ((CTVRuler)r).GetPosition(ref x, ref y); positions.Add(new Point(x, y)); };
+            tv.Ruler.ViewType = enumRulerStyle.rsVerticalRuler;
+            tv.Ruler.SetPosition(tv.Screen(4, 0).X, tv.Screen(4, 5).Y);
+            tv.Ruler.Visible = false;
+            tv.GetXScale(0).Range.ActualMax = 20;
+            Assert.Empty(positions);
+            tv.Ruler.Visible = true;
+            tv.Ruler.SetScValue(tv.GetXScale(0), 4, 0);
+            tv.GetYScale(0).Range.ActualMax = 20;
+            Assert.Empty(positions);
+            int shownX = 0, shownY = 0;
+            tv.Ruler.GetPosition(ref shownX, ref shownY);
+            tv.GetXScale(0).Range.ActualMax = 10;
+            Assert.Equal(new[] { new Point(shownX, shownY) }, positions);
+        }
+
+        [Fact]
         public void PrintsTheChartWithItsLegend()
         {
             var tv = TestViewer.Show();
