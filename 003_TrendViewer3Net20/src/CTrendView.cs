@@ -332,6 +332,10 @@ namespace TrendViewer3.Net20
             if (font != null)
             {   // each scale disposes its font when the size changes: it gets a copy
                 pScale.SetLogFont(new Font(font, font.Style));
+                if (m_RegionData.GetCalculateFont())
+                {   // the size stays the one the layout calculated
+                    pScale.SetFontSize(m_RegionData.GetFontSize());
+                }
             }
             pScale.SetOverviewBar(m_RegionData.GetOverviewBars());
             pScale.SetScaleLegend(m_RegionData.GetScaleLegends());
@@ -886,6 +890,7 @@ namespace TrendViewer3.Net20
             bool wasRotated = GetRotated();
             enumPrintLegendStyles legendPos = m_pRegionizer.GetLegendPos();
             Point printOffset = m_pRegionizer.GetPrintOffset();
+            bool calculateFont = m_pRegionizer.GetCalculateFont();
             CRectEx screenRect = m_LastTrendRect.Clone();
 
             m_bLockUpdate = true;
@@ -909,7 +914,7 @@ namespace TrendViewer3.Net20
                 m_pRegionizer.SetRotated(wasRotated);
                 m_pRegionizer.SetLegendPos(legendPos);
                 m_pRegionizer.SetPrintOffset(printOffset);
-                m_pRegionizer.SetCalculateFont(false);
+                m_pRegionizer.SetCalculateFont(calculateFont);
                 RecalcLayout(screenRect);
                 m_bLockUpdate = lockUpdate;
             }

@@ -153,6 +153,33 @@ namespace TrendViewer.Tests.TrendViewer
             Assert.Equal(new[] { new Point(shownX, shownY) }, positions);
         }
 
+        private static bool SamePicture(Bitmap a, Bitmap b)
+        {
+            for (int x = 0; x < a.Width; x++)
+                for (int y = 0; y < a.Height; y++)
+                    if (a.GetPixel(x, y) != b.GetPixel(x, y)) return false;
+            return true;
+        }
+
+        [Fact]
+        public void PrintingAndOrientationLeaveTheScreenAsItWas()
+        {
+            var tv = TestViewer.Show();
+            tv.LoadLine();
+            var before = tv.Snapshot();
+            var page = new Bitmap(800, 1000);
+            using (var g = Graphics.FromImage(page))
+            {
+                var graphics = g;
+                tv.PrintTrend(ref graphics, 0, 0, 800, 1000, false, enumPrintLegendStyles.plNoLegend);
+            }
+            Assert.True(SamePicture(before, tv.Snapshot()));
+            tv.Orientation = 1;
+            tv.Snapshot();
+            tv.Orientation = 0;
+            Assert.True(SamePicture(before, tv.Snapshot()));
+        }
+
         [Fact]
         public void PrintsTheChartWithItsLegend()
         {
