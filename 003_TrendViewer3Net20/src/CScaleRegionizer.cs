@@ -813,7 +813,7 @@ namespace TrendViewer3.Net20
 
             int
                 currentButtonCount = 0,
-                legendedCurves = curveList.GetEnabledCount(),
+                legendedCurves = (regionData.GetCurveButtons() == enumCurveButtons.cbNone) ? 0 : curveList.GetEnabledCount(),
                 maximumButtonCount = 0;
             if (buttonWidth > 0)
             {

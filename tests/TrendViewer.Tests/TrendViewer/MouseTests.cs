@@ -169,6 +169,7 @@ namespace TrendViewer.Tests.TrendViewer
             var tv = TestViewer.Show(2, 1);
             tv.LoadLine();
             tv.GetXScale(0).FollowModeButton = true;
+            tv.CurveButtons = enumCurveButtons.cbTop;
             tv.Snapshot();
             int curveChanged = 0;
             tv.CurveChanged += c => curveChanged++;
@@ -185,6 +186,14 @@ namespace TrendViewer.Tests.TrendViewer
             tv.Down(fmButton.X, fmButton.Y);
             tv.Up(fmButton.X, fmButton.Y);
             Assert.NotEqual(followMode, tv.GetXScale(0).FollowMode);
+
+            // "none": no curve button is drawn or hit
+            tv.CurveButtons = enumCurveButtons.cbNone;
+            var bmp = tv.Snapshot();
+            Assert.Equal(0, TestViewer.CountColor(bmp, Color.Black, new Rectangle(curveButton.X - 4, curveButton.Y - 4, 9, 9)));
+            tv.Down(curveButton.X, curveButton.Y);
+            tv.Up(curveButton.X, curveButton.Y);
+            Assert.False(tv.GetCurve(1).Visible);
         }
 
         [Fact]

@@ -181,6 +181,30 @@ namespace TrendViewer.Tests.TrendViewer
         }
 
         [Fact]
+        public void StripChartsBandTheCurvesAsTheirScales()
+        {
+            foreach (var style in new[] { enumStripChartsStyle.scLeftSide, enumStripChartsStyle.scBothSides })
+            {
+                var tv = TestViewer.Show(2, 2);
+                tv.LoadLine();
+                tv.GetYScale(1).Range.ActualMin = 0;
+                tv.GetYScale(1).Range.ActualMax = 100;
+                tv.GetCurve(1).YScale = tv.GetYScale(1);
+                tv.GetYScale(0).Position.SetPosition(enumScaleGroup.sgLeft, 0, 0, 50);
+                tv.GetYScale(1).Position.SetPosition(enumScaleGroup.sgLeft, 0, 1, 50);
+                tv.GetCurve(1).LineStyle.Color = Color.Red;
+                tv.GetCurve(1).Data.AddXData(new double[] { 0, 10 }, 2);
+                tv.GetCurve(1).Data.AddYData(new double[] { 45, 45 }, new int[2], false, 2);
+                tv.StripChartsStyle = style;
+                var bmp = tv.Snapshot();
+                int x = 0, y = 0;
+                tv.GetYScale(1).CalculatePoint(45, ref x, ref y);
+                Assert.True(TestViewer.CountColor(bmp, Color.Red, new Rectangle(tv.Screen(2, 0).X, y - 1, 100, 3)) > 50);
+                TestViewer.CloseAll();
+            }
+        }
+
+        [Fact]
         public void PrintsTheChartWithItsLegend()
         {
             var tv = TestViewer.Show();
