@@ -55,6 +55,7 @@ namespace TrendViewer3.Net20
             pCurveRegionizer.Calculate(legendRect, ref pCurveRect, curveList, circleScaleList, ref regionData, ref curveRegions);
             this.SetCurveRegions(curveRegions);
             curveList.SetRegions(this.GetCurveRegions());
+            curveRegion.CopyRect(pCurveRect);   // moved past a left or top legend like the curves
             this.SetCurveRegion(curveRegion);
         }
     }

@@ -73,7 +73,7 @@ namespace TrendViewer3.Net20
                 legendRect.Top = trendRect.Top;
                 legendRect.Right = trendRect.Left + lrWidth;
                 legendRect.Bottom = trendRect.Bottom;
-                trendRect.Left += lrWidth;
+                trendRect = new CRectEx(trendRect.Left + lrWidth, trendRect.Top, trendRect.Right, trendRect.Bottom);
             }
             else if ((regionData.IsTop()))
             {

@@ -18,6 +18,22 @@ namespace TrendViewer3.Net20 {
         internal CTrendLegend() {
         }
 
+        //  draws a text as a picture, as the scales draw theirs: a print page of Mono places
+        //  DrawString in points, past the page unit and the transform
+        private static void DrawText(CTrendGraphics pDC, string text, Font font, Brush brush, Point pos) {
+            Size size;
+            using (Bitmap measure = new Bitmap(1, 1))
+            using (Graphics g = Graphics.FromImage(measure)) {
+                size = Size.Ceiling(g.MeasureString(text, font));
+            }
+            using (Bitmap bitmap = new Bitmap(size.Width, size.Height)) {
+                using (Graphics g = Graphics.FromImage(bitmap)) {
+                    g.DrawString(text, font, brush, 0, 0);
+                }
+                pDC.DrawImage(bitmap, pos.X, pos.Y, size.Width, size.Height);
+            }
+        }
+
         internal void Draw(CTrendGraphics pDC, Font drawFont, Color backColor, CTrendCurveList curveList, CRegionizer regionizer) {
             //  prevent NULL pointers
             if (pDC == null) {
@@ -80,7 +96,7 @@ namespace TrendViewer3.Net20 {
                 }
                 SizeF sizeFloat = pDC.MeasureString(curveName, drawFont); // cell height depends on font size
                 Point textPos = new Point(rect.Left, rect.Top + (int)(rect.Height * 0.1));
-                pDC.DrawString(curveName, drawFont, new SolidBrush(color), textPos);
+                DrawText(pDC, curveName, drawFont, new SolidBrush(color), textPos);
                 //  move rect
                 rect.Offset((int)sizeFloat.Width, 0);
 
@@ -92,7 +108,7 @@ namespace TrendViewer3.Net20 {
                 SolidBrush blackBrush = new SolidBrush(Color.Black);
                 textPos.X = rect.Left;
                 textPos.Y = rect.Top + (int)(rect.Height * 0.05);
-                pDC.DrawString("[", drawFont, blackBrush, textPos);
+                DrawText(pDC, "[", drawFont, blackBrush, textPos);
 
                 //  move rect
                 rect.Offset((int)sizeFloat.Width, 0);
@@ -112,7 +128,7 @@ namespace TrendViewer3.Net20 {
                 blackBrush.Color = scaleColor;
                 textPos.X = rect.Left;
                 textPos.Y = rect.Top + (int)(rect.Height * 0.1);
-                pDC.DrawString(scaleName, drawFont, blackBrush, textPos);
+                DrawText(pDC, scaleName, drawFont, blackBrush, textPos);
                 //  move rect
                 rect.Offset((int)sizeFloat.Width, 0);
 
@@ -122,7 +138,7 @@ namespace TrendViewer3.Net20 {
                 textPos.X = rect.Left;
                 textPos.Y = rect.Top + (int)(rect.Height * 0.05);
                 blackBrush.Color = Color.Black;
-                pDC.DrawString("]", drawFont, blackBrush, textPos);
+                DrawText(pDC, "]", drawFont, blackBrush, textPos);
                 blackBrush.Dispose();
             }
         }

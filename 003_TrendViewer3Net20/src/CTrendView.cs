@@ -892,16 +892,33 @@ namespace TrendViewer3.Net20
             Point printOffset = m_pRegionizer.GetPrintOffset();
             bool calculateFont = m_pRegionizer.GetCalculateFont();
             CRectEx screenRect = m_LastTrendRect.Clone();
+            // the ruler is printed at its value
+            CTrendScale rulerScale = GetRulerScale();
+            Point rulerCenter = m_pRuler.m_Center;
+            CVariantValue<double> rulerValue = new CVariantValue<double>(0.0);
+            bool moveRuler = m_pRuler.IsActive() && rulerScale != null;
+            if (moveRuler)
+            {
+                bool inRange = false;
+                m_pRuler.GetValue(rulerScale, rulerCenter, ref rulerValue, ref inRange);
+            }
 
             m_bLockUpdate = true;
+            System.Drawing.Drawing2D.GraphicsState state = pdc.Save();
             try
             {
                 m_pRegionizer.SetRotated(rotated);
                 m_pRegionizer.SetLegendPos(legendStyle);
                 m_pRegionizer.SetPrintOffset(new Point(0, 0));
                 m_pRegionizer.SetCalculateFont(true);
-                CRectEx printRect = new CRectEx(left, top, left + width, top + height);
+                // laid out at 0,0 like the screen, moved to left,top as a whole
+                CRectEx printRect = new CRectEx(0, 0, width, height);
                 RecalcLayout(printRect);
+                if (moveRuler)
+                {
+                    m_pRuler.GetPosition(rulerScale, rulerValue, ref m_pRuler.m_Center);
+                }
+                pdc.TranslateTransform(left, top);
                 Draw(pdc, printRect, true, false);
                 if (legendStyle != enumPrintLegendStyles.plNoLegend)
                 {
@@ -911,6 +928,8 @@ namespace TrendViewer3.Net20
             }
             finally
             {
+                pdc.Restore(state);
+                m_pRuler.m_Center = rulerCenter;
                 m_pRegionizer.SetRotated(wasRotated);
                 m_pRegionizer.SetLegendPos(legendPos);
                 m_pRegionizer.SetPrintOffset(printOffset);

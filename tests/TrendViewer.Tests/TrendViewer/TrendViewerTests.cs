@@ -1,3 +1,4 @@
+using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Printing;
@@ -228,6 +229,45 @@ namespace TrendViewer.Tests.TrendViewer
             tv.PrintTrend(doc, 0, 0, 400, 300, true, enumPrintLegendStyles.plNoLegend);
             Assert.Equal(1, pages);
             Assert.True(TestViewer.CountColor(((BitmapPrintController)doc.PrintController).Page, Color.Red, new Rectangle(0, 0, 400, 300)) > 100);
+        }
+
+        [Fact]
+        public void PrintGoesIntoTheRectangleWithTheRulerAtItsValue()
+        {
+            var tv = TestViewer.Show();
+            tv.GetCurve(0).LineStyle.Color = Color.Red;
+            tv.LoadLine();
+            tv.Ruler.ViewType = enumRulerStyle.rsVerticalRuler;
+            tv.Ruler.Visible = true;
+            tv.Ruler.LineStyle.Color = Color.Blue;
+            tv.Ruler.SetScValue(tv.GetXScale(0), 4, 0);
+            var inside = new Rectangle(150, 100, 400, 600);
+            foreach (var style in new[] { enumPrintLegendStyles.plLeft, enumPrintLegendStyles.plBottom, enumPrintLegendStyles.plNoLegend })
+            {
+                var page = new Bitmap(700, 800);
+                using (var g = Graphics.FromImage(page))
+                {
+                    g.Clear(Color.White);
+                    var graphics = g;
+                    tv.PrintTrend(ref graphics, inside.X, inside.Y, inside.Width, inside.Height, false, style);
+                }
+                Assert.True(TestViewer.CountColor(page, Color.Red, inside) > 100);
+                for (int x = 0; x < page.Width; x++)
+                    for (int y = 0; y < page.Height; y++)
+                        if (!Rectangle.Inflate(inside, 2, 2).Contains(x, y))
+                            Assert.True(page.GetPixel(x, y).ToArgb() == Color.White.ToArgb(), style + " " + x + "," + y);
+                if (style != enumPrintLegendStyles.plNoLegend)
+                    continue;
+                // the curve y = x runs from 0 to 9: the ruler stands at 4 of it
+                int first = page.Width, last = 0, ruler = 0;
+                for (int x = 0; x < page.Width; x++)
+                {
+                    var column = new Rectangle(x, 0, 1, page.Height);
+                    if (TestViewer.CountColor(page, Color.Red, column) > 0) { first = Math.Min(first, x); last = x; }
+                    if (TestViewer.CountColor(page, Color.Blue, column) > 50) ruler = x;
+                }
+                Assert.InRange(ruler, first + (last - first) * 4 / 9 - 3, first + (last - first) * 4 / 9 + 3);
+            }
         }
 
         [Fact]
