@@ -548,7 +548,7 @@ namespace TrendViewer3.Net20
 
             // warning, if a point is in the scale region but outside of the
             // curve region, we must check for the limits also
-            if (region.GetRotated() == region.GetVertical()) // the scale runs along X
+            if (!region.GetVertical()) // the scale runs along X, rotated or not
             {
                 if (point.X < region.Left || point.X > region.Right)
                 {

@@ -787,11 +787,37 @@ namespace TrendViewer3.Net20
             m_ScaleList.Update();
             m_ScaleList.ArrangeScales();
             CBitmask mask = m_GlobalData.GetStripChartsGroupMask();
-            CRectEx rect = trendRect.Clone();
+            CRectEx rect = ToFrame(trendRect);
             CButtonList buttonList = m_ButtonList;
             m_pRegionizer.Calculate(ref rect, mask, m_CurveList, m_ScaleList, ref buttonList);
             m_LastTrendRect = trendRect.Clone();
             m_bRecalcLayout = false;
+        }
+
+        // Rotated, the chart is laid out in a frame of the swapped size at 0,0 and turned by -90
+        // degrees onto the screen: its x runs up from the bottom, its y to the right
+        private CRectEx ToFrame(CRectEx rect)
+        {
+            return GetRotated() ? new CRectEx(0, 0, rect.Height, rect.Width) : rect.Clone();
+        }
+
+        private void TurnFrame(CTrendGraphics pdc, CRectEx rect)
+        {
+            if (GetRotated())
+            {
+                pdc.TranslateTransform(rect.Left, rect.Bottom);
+                pdc.RotateTransform(-90);
+            }
+        }
+
+        private Point ToFrame(Point point)
+        {
+            return GetRotated() ? new Point(m_LastTrendRect.Bottom - point.Y, point.X - m_LastTrendRect.Left) : point;
+        }
+
+        private Point ToScreen(Point point)
+        {
+            return GetRotated() ? new Point(m_LastTrendRect.Left + point.Y, m_LastTrendRect.Bottom - point.X) : point;
         }
 
         #endregion
@@ -805,8 +831,11 @@ namespace TrendViewer3.Net20
                 RecalcLayout(rect);
             }
             m_pDrawDC = pdc;
+            System.Drawing.Drawing2D.GraphicsState state = pdc.Save();
             try
             {
+                TurnFrame(pdc, rect);
+                rect = ToFrame(rect);
                 m_CurveList.Update();
                 m_ButtonList.Update();
 
@@ -856,6 +885,7 @@ namespace TrendViewer3.Net20
             }
             finally
             {
+                pdc.Restore(state);
                 m_pDrawDC = null;
             }
         }
@@ -923,6 +953,7 @@ namespace TrendViewer3.Net20
                 if (legendStyle != enumPrintLegendStyles.plNoLegend)
                 {
                     Font font = GetLogFont() ?? Control.DefaultFont;
+                    TurnFrame(pdc, printRect);
                     m_TrendLegend.Draw(pdc, font, GetBackColor(), m_CurveList, m_pRegionizer);
                 }
             }
@@ -951,6 +982,7 @@ namespace TrendViewer3.Net20
 
         internal void OnButtonDown(uint nFlags, Point point)
         {
+            point = ToFrame(point);
             if (!GetInteractive())
             {
                 return;
@@ -1047,6 +1079,7 @@ namespace TrendViewer3.Net20
 
         internal void OnButtonUp(uint nFlags, Point point)
         {
+            point = ToFrame(point);
             if (m_ScaleHandlers.IsAttached())
             {
                 m_ScaleHandlers.CaptureCursorPreMove(ref point);   // the point held inside the plot
@@ -1072,6 +1105,7 @@ namespace TrendViewer3.Net20
 
         internal void OnMouseMove(uint nFlags, Point point)
         {
+            point = ToFrame(point);
             CRectEx cr = m_pRegionizer.GetCurveRegion();
             CInteractionHandler pHandler = null;
             if (m_ScaleHandlers.IsAttached() && m_ScaleHandlers.Count > 0)
@@ -1082,7 +1116,7 @@ namespace TrendViewer3.Net20
                 m_ScaleHandlers.CaptureCursorPostMove(ref moved);
                 if (moved != point)
                 {
-                    m_pFireEvent.SetCursorPos(moved);
+                    m_pFireEvent.SetCursorPos(ToScreen(moved));
                 }
                 m_CurCursor = m_ScaleHandlers.GetCurCursor(m_CurCursor);
                 RequestRefresh();
@@ -1104,7 +1138,7 @@ namespace TrendViewer3.Net20
                 pHandler.CaptureCursorPostMove(ref moved);
                 if (moved != point)
                 {
-                    m_pFireEvent.SetCursorPos(moved);
+                    m_pFireEvent.SetCursorPos(ToScreen(moved));
                 }
                 if (pHandler.m_CurCursor != enumMouseCursor.mcUnknown)
                 {

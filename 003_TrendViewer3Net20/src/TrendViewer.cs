@@ -629,7 +629,7 @@ namespace TrendViewer3.Net20
             CRectEx rt = m_TrendView.GetCurveRect();
             var rotated = m_TrendView.GetRotated();
             left = rotated ? rt.Top : rt.Left;
-            top = rotated ? rt.Left : rt.Top;
+            top = rotated ? Height - rt.Right : rt.Top;
             width = rotated ? rt.Height : rt.Width;
             height = rotated ? rt.Width : rt.Height;
         }

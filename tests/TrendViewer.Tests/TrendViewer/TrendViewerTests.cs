@@ -270,6 +270,48 @@ namespace TrendViewer.Tests.TrendViewer
             }
         }
 
+        private static Rectangle Bounds(Bitmap bmp, Color color)
+        {
+            int l = bmp.Width, t = bmp.Height, r = -1, b = -1;
+            for (int x = 0; x < bmp.Width; x++)
+                for (int y = 0; y < bmp.Height; y++)
+                    if (bmp.GetPixel(x, y).ToArgb() == color.ToArgb()) { l = Math.Min(l, x); t = Math.Min(t, y); r = x; b = Math.Max(b, y); }
+            return Rectangle.FromLTRB(l, t, r, b);
+        }
+
+        [Fact]
+        public void RotatedChartHasAVerticalXScaleWithItsMinimumAtTheBottom()
+        {
+            var tv = TestViewer.Show(3, 2);
+            tv.LoadLine();
+            tv.GetYScale(1).Range.ActualMin = 0;
+            tv.GetYScale(1).Range.ActualMax = 100;
+            tv.GetCurve(1).YScale = tv.GetYScale(1);
+            tv.GetCurve(1).LineStyle.Color = Color.Blue;
+            tv.GetCurve(1).Data.AddXData(new double[] { 0, 10 }, 2);
+            tv.GetCurve(1).Data.AddYData(new double[] { 50, 50 }, new int[2], false, 2);
+            tv.GetCurve(2).YScale = tv.GetYScale(1);
+            tv.GetCurve(2).LineStyle.Color = Color.Lime;
+            tv.GetCurve(2).Data.AddXData(new double[] { 0, 2 }, 2);
+            tv.GetCurve(2).Data.AddYData(new double[] { 80, 80 }, new int[2], false, 2);
+            tv.Rotated = true;
+            var bmp = tv.Snapshot();
+            Rectangle fifty = Bounds(bmp, Color.Blue), eighty = Bounds(bmp, Color.Lime);
+            Assert.True(fifty.Width <= 2 && fifty.Height > 200);        // X runs up the screen
+            Assert.True(eighty.Left > fifty.Right);                    // Y grows to the right
+            Assert.True(eighty.Top > fifty.Top + fifty.Height / 2);     // X from 0 to 2 is at the bottom
+
+            tv.Orientation = 1;
+            tv.TrendBackColor = Color.Yellow;
+            Assert.True(tv.SetTrendWindow(60, 100, 250, 200));
+            bmp = tv.Snapshot();
+            int left = 0, top = 0, width = 0, height = 0;
+            tv.GetTrendWindow(ref left, ref top, ref width, ref height);
+            Assert.Equal(new Rectangle(100, 400 - 310, 200, 250), new Rectangle(left, top, width, height));
+            Assert.Equal(Color.Yellow.ToArgb(), bmp.GetPixel(left + 5, top + 5).ToArgb());
+            Assert.Equal(Color.Yellow.ToArgb(), bmp.GetPixel(left + width - 5, top + height - 5).ToArgb());
+        }
+
         [Fact]
         public void RangeAndTickTextEventsReachTheHost()
         {
