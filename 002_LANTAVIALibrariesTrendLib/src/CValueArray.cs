@@ -965,9 +965,13 @@ namespace LANTAVIA.Libraries.TrendLib
             {
                 if (bound > 0 && bound < m_Bound && m_Count > bound)
                 {
-                    m_CyclePos = (LastPos() - bound);
+                    m_CyclePos = (LastPos() - bound + 1);
                 }
                 Align();
+                if (bound > 0 && m_pArrayList.Count > bound)
+                {   // verworfene Werte hinter der Grenze entfernen
+                    m_pArrayList.RemoveRange(bound, m_pArrayList.Count - bound);
+                }
             }
             else
             {
@@ -996,6 +1000,11 @@ namespace LANTAVIA.Libraries.TrendLib
             if (m_Count > bound)  // Spezialfall für Rohdaten schalten
             {
                 m_Count = bound;
+            }
+            m_MinPos = m_MaxPos = (-1);   // Min/Max der verbliebenen Werte neu suchen
+            if (m_Count > 0)
+            {
+                HandleRange(m_CyclePos, 0, m_Count);
             }
         }
 
@@ -1520,7 +1529,7 @@ namespace LANTAVIA.Libraries.TrendLib
                     return 0;
                 }
             }
-            return CopyToArray(srcPos, ref arrayList, srcPos, dataCount, (bCheckLinear));
+            return CopyToArray(srcPos, ref arrayList, 0, dataCount, (bCheckLinear));
         }
 
         public int GetArray(ref ArrayList vArray, int pos, int count)

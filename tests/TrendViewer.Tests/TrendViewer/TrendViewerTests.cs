@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Printing;
+using System.Linq;
 using TrendViewer3.Net20;
 using Xunit;
 
@@ -130,6 +131,59 @@ namespace TrendViewer.Tests.TrendViewer
             Assert.Equal(8, curve.GetAuxValue(shown));
             Assert.NotEqual(curve.GetAuxVisible(enumCurveAuxLine.crvAuxLineFirst), curve.GetAuxVisible(enumCurveAuxLine.crvAuxLineSecond));
             Assert.True(TestViewer.CountColor(bmp, Color.Red, new Rectangle(0, tv.Screen(0, 8).Y - 1, tv.Width, 3)) > 50);
+        }
+
+        // points (x, 10x) added to the curve as 004's Curve dialog adds them
+        private static void AddPoints(CTVData data, params double[] xs)
+        {
+            var ys = new double[xs.Length];
+            for (int i = 0; i < xs.Length; i++) ys[i] = 10 * xs[i];
+            data.AddXData(xs, xs.Length);
+            data.AddYData(ys, new int[xs.Length], false, xs.Length);
+        }
+
+        // the X values the curve holds, then its data range X min, X max, Y min, Y max
+        private static double[] PointsAndRange(CTVData data)
+        {
+            double[] xs = new double[0], ys = new double[0];
+            int[] state = new int[0];
+            data.GetXData(0, ref xs, data.GetXDataCount(), false);
+            data.GetYData(0, ref ys, ref state, false, data.GetYDataCount(), false);
+            for (int i = 0; i < xs.Length; i++) Assert.Equal(10 * xs[i], ys[i]);
+            double xMin = 0, xMax = 0, yMin = 0, yMax = 0;
+            data.GetDataRange(ref xMin, ref xMax, ref yMin, ref yMax);
+            return xs.Concat(new[] { xMin, xMax, yMin, yMax }).ToArray();
+        }
+
+        private static double[] Seq(int from, int to) { return Enumerable.Range(from, to - from + 1).Select(i => (double)i).ToArray(); }
+
+        [Fact]
+        public void LimitedCurveKeepsTheNewestPointsAndTheirRange()
+        {
+            var data = TestViewer.Show().GetCurve(0).Data;
+            AddPoints(data, Seq(0, 19));
+            data.MaxDataSets = 16;
+            Assert.Equal(Seq(4, 19).Concat(new double[] { 4, 19, 40, 190 }), PointsAndRange(data));
+            data.MaxDataSets = 8;
+            Assert.Equal(Seq(12, 19).Concat(new double[] { 12, 19, 120, 190 }), PointsAndRange(data));
+            AddPoints(data, 100, 101, 102);
+            data.MaxDataSets = 12;
+            Assert.Equal(new double[] { 15, 16, 17, 18, 19, 100, 101, 102, 15, 102, 150, 1020 }, PointsAndRange(data));
+            data.MaxDataSets = 0;
+            AddPoints(data, 200, 201);
+            Assert.Equal(new double[] { 15, 16, 17, 18, 19, 100, 101, 102, 200, 201, 15, 201, 150, 2010 }, PointsAndRange(data));
+        }
+
+        [Fact]
+        public void ReplaceOnALimitedCurve()
+        {
+            var data = TestViewer.Show().GetCurve(0).Data;
+            AddPoints(data, Seq(0, 99));
+            data.MaxDataSets = 64;
+            var xs = Seq(1000, 1049);
+            Assert.Equal(50, data.ReplaceXData(10, xs, 50));
+            Assert.Equal(50, data.ReplaceYData(10, xs.Select(x => 10 * x).ToArray(), new int[50], false, 50));
+            Assert.Equal(Seq(36, 45).Concat(xs).Concat(Seq(96, 99)).Concat(new double[] { 36, 1049, 360, 10490 }), PointsAndRange(data));
         }
 
         [Fact]
