@@ -297,10 +297,7 @@ namespace TrendViewer3.Net20
                 m_LastPos = new CVariantValue<double>(x);
                 pScale.CalcScaleValue(m_Center, ref m_LastPos);
             }
-            // the scale gives the coordinate along it, the other one stays
-            Point point = m_Center;
-            pScale.CalcScalePoint(m_LastPos, ref point);
-            if (pScale.GetPosition().IsHorizontal()) m_Center.X = point.X; else m_Center.Y = point.Y;
+            SetLayoutValue(pScale, m_LastPos);
             if (this.GetType() == (int)lvType.lvCrosshair)
             {
                 pSubject = new CTrendObiatorData(null, eEventId.crosshairPosChanged);
@@ -312,6 +309,35 @@ namespace TrendViewer3.Net20
                 RulerPosChanged(pSubject);
             }
 
+        }
+
+        // the value where the legend stands on the scale: the value it was set to, else the one under its position
+        internal CVariantValue<double> GetLayoutValue(CTrendScale pScale)
+        {
+            if (m_LastPos != null && !m_LastPos.IsEmpty)
+            {
+                return m_LastPos;
+            }
+            int along = pScale.GetPosition().IsHorizontal() ? m_Center.X : m_Center.Y;
+            if (along < 0 || pScale.GetCurveRect().IsEmpty)
+            {
+                return null;
+            }
+            CVariantValue<double> value = new CVariantValue<double>(0.0);
+            pScale.CalcScaleValue(m_Center, ref value);
+            return value;
+        }
+
+        // the scale gives the coordinate along it, the other one stays
+        internal void SetLayoutValue(CTrendScale pScale, CVariantValue<double> value)
+        {
+            if (value == null)
+            {
+                return;
+            }
+            Point point = m_Center;
+            pScale.CalcScalePoint(value, ref point);
+            if (pScale.GetPosition().IsHorizontal()) m_Center.X = point.X; else m_Center.Y = point.Y;
         }
 
         internal CLineStyle GetLineStyle()

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
 using LANTAVIA.Libraries;
@@ -784,14 +785,39 @@ namespace TrendViewer3.Net20
 
         private void RecalcLayout(CRectEx trendRect)
         {
+            // the shown rulers and the crosshair keep their values on their scales
+            List<KeyValuePair<CLegendView, CTrendScale>> legends = GetLegendScales();
+            List<CVariantValue<double>> values = legends.ConvertAll(l => l.Key.GetLayoutValue(l.Value));
             m_ScaleList.Update();
             m_ScaleList.ArrangeScales();
             CBitmask mask = m_GlobalData.GetStripChartsGroupMask();
             CRectEx rect = ToFrame(trendRect);
             CButtonList buttonList = m_ButtonList;
             m_pRegionizer.Calculate(ref rect, mask, m_CurveList, m_ScaleList, ref buttonList);
+            for (int i = 0; i < legends.Count; i++)
+            {
+                legends[i].Key.SetLayoutValue(legends[i].Value, values[i]);
+            }
             m_LastTrendRect = trendRect.Clone();
             m_bRecalcLayout = false;
+        }
+
+        // each shown ruler, the view's and the curves', and the crosshair with the scales it stands on
+        private List<KeyValuePair<CLegendView, CTrendScale>> GetLegendScales()
+        {
+            List<KeyValuePair<CLegendView, CTrendScale>> legends = new List<KeyValuePair<CLegendView, CTrendScale>>();
+            legends.Add(new KeyValuePair<CLegendView, CTrendScale>(m_pRuler, GetRulerScale()));
+            for (int i = 0; i < m_CurveList.GetCount(); i++)
+            {
+                CTrendCurve pCurve = m_CurveList.GetCurve(i);
+                CLegendView pRuler = pCurve.GetRuler();
+                bool vertical = pRuler.GetViewType() == enumRulerStyle.rsVerticalRuler;
+                legends.Add(new KeyValuePair<CLegendView, CTrendScale>(pRuler, pRuler.GetRefScale() ?? (vertical ? pCurve.GetXScale() : pCurve.GetYScale())));
+            }
+            legends.Add(new KeyValuePair<CLegendView, CTrendScale>(m_pCrosshair, m_ScaleList.GetXScale(0)));
+            legends.Add(new KeyValuePair<CLegendView, CTrendScale>(m_pCrosshair, m_ScaleList.GetYScale(0)));
+            legends.RemoveAll(l => !l.Key.IsActive() || l.Value == null);
+            return legends;
         }
 
         // Rotated, the chart is laid out in a frame of the swapped size at 0,0 and turned by -90
@@ -922,16 +948,6 @@ namespace TrendViewer3.Net20
             Point printOffset = m_pRegionizer.GetPrintOffset();
             bool calculateFont = m_pRegionizer.GetCalculateFont();
             CRectEx screenRect = m_LastTrendRect.Clone();
-            // the ruler is printed at its value
-            CTrendScale rulerScale = GetRulerScale();
-            Point rulerCenter = m_pRuler.m_Center;
-            CVariantValue<double> rulerValue = new CVariantValue<double>(0.0);
-            bool moveRuler = m_pRuler.IsActive() && rulerScale != null;
-            if (moveRuler)
-            {
-                bool inRange = false;
-                m_pRuler.GetValue(rulerScale, rulerCenter, ref rulerValue, ref inRange);
-            }
 
             m_bLockUpdate = true;
             System.Drawing.Drawing2D.GraphicsState state = pdc.Save();
@@ -944,10 +960,6 @@ namespace TrendViewer3.Net20
                 // laid out at 0,0 like the screen, moved to left,top as a whole
                 CRectEx printRect = new CRectEx(0, 0, width, height);
                 RecalcLayout(printRect);
-                if (moveRuler)
-                {
-                    m_pRuler.GetPosition(rulerScale, rulerValue, ref m_pRuler.m_Center);
-                }
                 pdc.TranslateTransform(left, top);
                 Draw(pdc, printRect, true, false);
                 if (legendStyle != enumPrintLegendStyles.plNoLegend)
@@ -960,7 +972,6 @@ namespace TrendViewer3.Net20
             finally
             {
                 pdc.Restore(state);
-                m_pRuler.m_Center = rulerCenter;
                 m_pRegionizer.SetRotated(wasRotated);
                 m_pRegionizer.SetLegendPos(legendPos);
                 m_pRegionizer.SetPrintOffset(printOffset);

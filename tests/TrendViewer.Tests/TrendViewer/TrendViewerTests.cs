@@ -208,6 +208,24 @@ namespace TrendViewer.Tests.TrendViewer
             Assert.Equal(new[] { new Point(shownX, shownY) }, positions);
         }
 
+        [Fact]
+        public void ShownRulerStaysAtItsValueWhenTheLayoutChanges()
+        {
+            var tv = TestViewer.Show();
+            tv.LoadLine();
+            tv.Ruler.ViewType = enumRulerStyle.rsVerticalRuler;
+            tv.Ruler.Visible = true;
+            tv.Ruler.SetScValue(tv.GetXScale(0), 4, 0);
+            int rulerX = 0, rulerY = 0;
+            tv.Size = new Size(900, 400);
+            tv.Ruler.GetPosition(ref rulerX, ref rulerY);
+            Assert.Equal(tv.Screen(4, 0).X, rulerX);
+            tv.Rotated = true;
+            tv.Snapshot();
+            tv.Ruler.GetPosition(ref rulerX, ref rulerY);
+            Assert.Equal(tv.Screen(4, 0).X, rulerX);
+        }
+
         private static bool SamePicture(Bitmap a, Bitmap b)
         {
             for (int x = 0; x < a.Width; x++)
