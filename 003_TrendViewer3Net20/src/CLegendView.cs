@@ -291,12 +291,7 @@ namespace TrendViewer3.Net20
             {
                 return;
             }
-            if (m_LastPos == null || m_LastPos.IsEmpty)
-            {
-                double x = 0;
-                m_LastPos = new CVariantValue<double>(x);
-                pScale.CalcScaleValue(m_Center, ref m_LastPos);
-            }
+            m_LastPos = GetLayoutValue(pScale);
             SetLayoutValue(pScale, m_LastPos);
             if (this.GetType() == (int)lvType.lvCrosshair)
             {
