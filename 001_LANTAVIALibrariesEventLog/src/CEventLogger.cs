@@ -204,7 +204,7 @@ namespace LANTAVIA.Libraries.EventLog {
 
 		public static void TraceErrorException (string customMsg, Exception ex) {
 			string description = ExceptionDescription (customMsg, ex);
-			TraceError (description);
+			TraceError ("{0}", description);
 		}
 
 		public static void TraceErrorException (Exception ex) {
@@ -213,7 +213,7 @@ namespace LANTAVIA.Libraries.EventLog {
 
 		public static void TraceDebugException (string customMsg, Exception ex) {
 			string description = ExceptionDescription (customMsg, ex);
-			TraceDebug (description);
+			TraceDebug ("{0}", description);
 		}
 
 		public static void TraceDebugException (Exception ex) {
@@ -222,7 +222,7 @@ namespace LANTAVIA.Libraries.EventLog {
 
 		public static void TraceWarningException (string customMsg, Exception ex) {
 			string description = ExceptionDescription (customMsg, ex);
-			TraceWarning (description);
+			TraceWarning ("{0}", description);
 		}
 
 		public static void TraceWarningException (Exception ex) {
@@ -231,7 +231,7 @@ namespace LANTAVIA.Libraries.EventLog {
 
 		public static void TraceCriticalErrorException (string customMsg, Exception ex) {
 			string description = ExceptionDescription (customMsg, ex);
-			TraceCriticalError (description);
+			TraceCriticalError ("{0}", description);
 		}
 
 		public static void TraceCriticalErrorException (Exception ex) {

@@ -68,6 +68,11 @@ namespace TrendViewer.Tests.EventLog
             Assert.Equal(EventLogEntryType.Error, e[0].EntryType);
             Assert.Equal(EventLogEntryType.Warning, e[1].EntryType);
             Assert.DoesNotContain("Message:", e[1].Message);
+
+            // braces in the exception's text are written as they stand
+            try { throw new InvalidOperationException("{0} {x}"); }
+            catch (Exception ex) { CTraceLog.TraceErrorException("in {curly} braces", ex); }
+            Assert.Contains("Message: in {curly} braces", Entries()[2].Message);
         }
 
         [Fact]
