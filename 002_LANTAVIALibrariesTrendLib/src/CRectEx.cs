@@ -65,17 +65,17 @@ namespace LANTAVIA.Libraries.TrendLib
 
         public void DeflateRect(int x, int y)
         {
-            Left	-=	x;
+            Left	+=	x;
             Right   -= x;
-            Top		-=	y;
+            Top		+=	y;
             Bottom  -= y;
         }
 
         public void DeflateRect(int leftDef, int topDef, int rightDef, int bottomDef)
         {
-            Left    -= leftDef;
+            Left    += leftDef;
             Right   -= rightDef;
-            Top     -= topDef;
+            Top     += topDef;
             Bottom  -= bottomDef;
         }
 
@@ -197,7 +197,7 @@ namespace LANTAVIA.Libraries.TrendLib
 
         public void MoveToXY(int x, int y)
         {
-            this.Offset(x,y);
+            this.Offset(x - this.Left, y - this.Top);
         }
 
         public void MoveCenter(Point center)
@@ -241,14 +241,18 @@ namespace LANTAVIA.Libraries.TrendLib
         public void Rotate(Point center, int angle)
         {
             C90Matrix c90Matrix = new C90Matrix(angle);
-            Rectangle rect = new Rectangle();
-            rect.Offset(center.X,center.Y);
-            Point p1 = new Point(this.X,0);
-            Point p2 = new Point(0,this.Y);
-            Point p1T = c90Matrix.Rotate(p1);
-            rect.X      = p1T.X;
-            rect.Y      = c90Matrix.Rotate(p2).Y;
+            Rectangle rect = CloneAsRectangle();
             rect.Offset(-center.X,-center.Y);
+            Point p1 = new Point(rect.Left,rect.Top);
+            Point p2 = new Point(rect.Right,rect.Bottom);
+            Point p1T = c90Matrix.Rotate(p1);
+            Point p2T = c90Matrix.Rotate(p2);
+            rect.X      = p1T.X;
+            rect.Y      = p1T.Y;
+            rect.Width  = p2T.X-p1T.X;
+            rect.Height = p2T.Y-p1T.Y;
+            rect.Offset(center.X,center.Y);
+            Normalize(ref rect);
             m_Rectangle = new Rectangle(rect.X,rect.Y,rect.Width,rect.Height);
         }
 
@@ -383,7 +387,7 @@ namespace LANTAVIA.Libraries.TrendLib
             }
             set
             {
-                this.m_Rectangle = new Rectangle(value,this.Top,this.Width,this.Height);
+                this.m_Rectangle = new Rectangle(value,this.Top,(this.Right-value),this.Height);
             }
         }
 
@@ -541,6 +545,11 @@ namespace LANTAVIA.Libraries.TrendLib
 
         public override bool Equals(object obj)
         {
+            CRectEx other = obj as CRectEx;
+            if (other != null)
+            {
+                return m_Rectangle.Equals(other.m_Rectangle);
+            }
             return m_Rectangle.Equals(obj);
         }
 

@@ -45,7 +45,6 @@ namespace TrendViewer3.Net20 {
             CRectEx rect = m_Rect.Clone();
             Point pixel;
             if ((lb & !vh) | (!lb & vh)) {
-                rect.Width = rect.Right - point.X;
                 rect.Left = point.X;
                 rect.Bottom = point.Y;
                 pixel = new Point(m_Rect.Left, m_Rect.Bottom);

@@ -1400,7 +1400,7 @@ namespace TrendViewer3.Net20
                     RequestRefresh();
                     break;
                 case CTrendObiator.eEventId.refresh:
-                    RequestRefresh();
+                    RequestLayout();
                     break;
                 case CTrendObiator.eEventId.curveXScaleChanged:
                     m_CurveList.DataChanged(ref pCurve);

@@ -32,6 +32,11 @@ namespace TrendViewer.Tests.TrendViewer
             Assert.True(changing >= 1 && changed == 1);
             tv.Drag(new Point(20, tv.Screen(5, 5).Y), new Point(20, tv.Screen(5, 5).Y + 40));   // left button: the minimum only
             Assert.NotEqual(10, tv.GetYScale(0).Range.ActualMax - tv.GetYScale(0).Range.ActualMin, 3);
+            var bottom = tv.Screen(5, tv.GetYScale(0).Range.ActualMin);
+            var onX = new Point(bottom.X, bottom.Y + 20);
+            tv.Drag(onX, new Point(onX.X + 40, onX.Y));   // left button on the X scale: its minimum goes down, its maximum stays
+            Assert.True(tv.GetXScale(0).Range.ActualMin < 0);
+            Assert.Equal(10, tv.GetXScale(0).Range.ActualMax);
         }
 
         [Fact]
@@ -186,6 +191,15 @@ namespace TrendViewer.Tests.TrendViewer
             tv.Down(fmButton.X, fmButton.Y);
             tv.Up(fmButton.X, fmButton.Y);
             Assert.NotEqual(followMode, tv.GetXScale(0).FollowMode);
+
+            // a shown curve that is disabled loses its button at the next drawing
+            tv.GetCurve(1).Visible = true;
+            tv.Snapshot();
+            tv.GetCurve(1).Enabled = false;
+            tv.Snapshot();
+            Assert.True(tv.Buttons.GetCurveButtonList().GetButton(1).GetRegion().GetRect().IsEmpty);
+            tv.GetCurve(1).Enabled = true;
+            tv.GetCurve(1).Visible = false;
 
             // "none": no curve button is drawn or hit
             tv.CurveButtons = enumCurveButtons.cbNone;
