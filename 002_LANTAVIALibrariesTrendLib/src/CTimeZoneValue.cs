@@ -65,7 +65,7 @@ namespace LANTAVIA.Libraries.TrendLib
 			dateTime = DateTime.FromOADate(value);
 			dateTime = m_TimeZoneInfo.ToLocalTime(dateTime);
 			Int32 ts = m_TimeSpan;
-			if (m_TimeZoneInfo.IsDaylightSavingTime(dateTime))
+			if (m_TimeZoneInfo.Name != "GMT Standard Time" && m_TimeZoneInfo.IsDaylightSavingTime(dateTime))
 				ts += m_TimeZoneInfo.GetDaylightHashCode();
 			TimeSpan timeSpan = new TimeSpan(0, ts, 0);
 			dateTime = dateTime.Subtract(timeSpan);
@@ -101,7 +101,7 @@ namespace LANTAVIA.Libraries.TrendLib
 			if (m_TimeZoneInfo.Name != "GMT Standard Time")
 			{
 				if (m_TimeZoneInfo.IsDaylightSavingTime(DateTime.FromOADate(value)))
-					srcBias += destTimeZone.GetDaylightHashCode();
+					srcBias += m_TimeZoneInfo.GetDaylightHashCode();
 			}
 			Int32 destBias = destTimeZone.TimeZoneStruct.Bias;
 			if (destTimeZone.Name != "GMT Standard Time")
