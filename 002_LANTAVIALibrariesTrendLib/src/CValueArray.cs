@@ -395,7 +395,7 @@ namespace LANTAVIA.Libraries.TrendLib
                     anzDel = Math.Min((m_pArrayList.Count - pos), ret);
                     m_pArrayList.RemoveRange(pos, anzDel);
                 }
-                m_pArrayList.InsertRange(pos, arrayList);
+                m_pArrayList.InsertRange(pos, arrayList.GetRange(srcPos, ret));
                 m_Count = m_pArrayList.Count;
                 if (m_Bound < m_pArrayList.Capacity)
                 {
@@ -540,18 +540,16 @@ namespace LANTAVIA.Libraries.TrendLib
 
                     if (normcount > 0)
                     {
-                        int[] pBuffer = new int[0];
-                        ret = CopyToArray(srcPos, ref pBuffer, normcount);
-                        CVariantValue<T> value = new CVariantValue<T>(pBuffer[0]);
-                        array.SetValueToArray(dstPos, value, (bCheckLinear));
+                        ArrayList pList = new ArrayList();
+                        array.GetArray(ref pList, srcPos, normcount);
+                        ret = CopyToArray(dstPos, ref pList, 0, pList.Count, (bCheckLinear));
                     }
 
                     for (int i = normcount; i < count; i++)
                     {
-                        int[] pBuffer = new int[0];
-                        ret += CopyToArray(i + srcPos, ref pBuffer, 1);
-                        CVariantValue<T> value = new CVariantValue<T>(pBuffer[0]);
-                        array.SetValueToArray(dstPos + ret, value, (bCheckLinear));
+                        ArrayList pList = new ArrayList();
+                        array.GetArray(ref pList, i + srcPos, 1);
+                        ret += CopyToArray(dstPos + i, ref pList, 0, pList.Count, (bCheckLinear));
                     }
                 }
                 else
@@ -1084,7 +1082,7 @@ namespace LANTAVIA.Libraries.TrendLib
                 { // muss voher Increase machen
                     pos = m_Count;
                 }
-                SetValueToArray(IncCount(), value, (bCheckLinear));
+                SetValueToArray((pos < m_Count) ? CyclePos(pos) : IncCount(), value, (bCheckLinear));
             }
             HandleRange(m_CyclePos, pos, 1);
             return CValueArrayEnum.eVaError.vaNoError;
@@ -1104,7 +1102,7 @@ namespace LANTAVIA.Libraries.TrendLib
             {
                 return m_LastError = CValueArrayEnum.eVaError.vaOverflow;
             }
-            SetValueToArray(pos, value, (bCheckLinear));
+            SetValueToArray(CyclePos(pos), value, (bCheckLinear));
             if (m_IsLocked)
             {
                 HandleRange(m_CyclePos, pos, 1);
@@ -1235,7 +1233,7 @@ namespace LANTAVIA.Libraries.TrendLib
         {
             if (count <= 0) return 0;
 
-            return CopyArray(m_Count, array, pos, count, true, adjCalib);
+            return CopyArray(m_Count, array, pos, count, true, adjCalib, true);
         }
 
         public CVariantValue<T> LastValue()
@@ -1497,7 +1495,7 @@ namespace LANTAVIA.Libraries.TrendLib
             {
                 if (arrayList.Count > 0)
                 {
-                    value = (CVariantValue<T>)m_pArrayList[0];
+                    value = (CVariantValue<T>)arrayList[0];
                 }
                 else
                 {
@@ -1518,7 +1516,7 @@ namespace LANTAVIA.Libraries.TrendLib
             {
                 if (arrayList.Count > 0)
                 {
-                    value = (CVariantValue<T>)m_pArrayList[0];
+                    value = (CVariantValue<T>)arrayList[0];
                 }
                 else
                 {
@@ -1601,6 +1599,7 @@ namespace LANTAVIA.Libraries.TrendLib
 
         public void Lock(int count)
         {
+            m_IsLocked = true;
             m_CyclePos = 0;
             m_Count = Math.Min(m_Size, count);
             if (m_Count > m_Bound)

@@ -80,6 +80,9 @@ namespace TrendViewer.Tests.TrendLib
             var ring = new CDblValueArray();
             ring.Create(4, 0, TypeCode.Double);
             for (int i = 1; i <= 6; i++) ring.AddValue(V(i), false);
+            ring.SetValue(1, V(40), false);   // a wrapped ring is written where it is read
+            Assert.Equal(new[] { 3.0, 40, 5, 6 }, Values(ring));
+            ring.SetValue(1, V(4), false);
             ring.SetBound(0);
             ring.StopCycle(true);
             Assert.Equal(new[] { 3.0, 4, 5, 6 }, Values(ring));
