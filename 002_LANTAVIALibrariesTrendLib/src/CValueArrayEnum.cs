@@ -5,7 +5,7 @@ namespace LANTAVIA.Libraries.TrendLib
         public enum eSortOrder
         {
             soAscending = 0,
-            soDescending = 0
+            soDescending = 1
         };
 
         public enum eVaCont
