@@ -55,6 +55,10 @@ namespace LANTAVIA.Libraries.TrendLib
 
         public static bool operator == (CVariantValueRange range1, CVariantValueRange range2)
         {
+            if ((object)range1 == null || (object)range2 == null)
+            {
+                return (object)range1 == (object)range2;
+            }
             try
             {
 				return range1.GetMin() == range2.GetMin() && range1.GetMax() == range2.GetMax();
