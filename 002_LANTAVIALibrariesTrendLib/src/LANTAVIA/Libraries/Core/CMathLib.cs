@@ -5,7 +5,7 @@ namespace LANTAVIA.Libraries.Core
 	public class CMathLib
 	{
 		public const int M_FALSE = 0;
-		public const int M_TRUE = 0;
+		public const int M_TRUE = 1;
 
 		public const double M_1_PI = 0.31830988618379067154;
 		public const double M_2_PI = 0.63661977236758134308;
