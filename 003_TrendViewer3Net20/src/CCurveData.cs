@@ -336,8 +336,11 @@ namespace TrendViewer3.Net20
                 this.m_pSymbol = new CBitmapCurveSymbol();
                 if (this.m_pSymbol.SetUserSymbol(strValue))
                 {
+                    if (this.m_UserSymbol == string.Empty)
+                    {
+                        this.m_TmpSymbolId = this.m_SymbolId;
+                    }
                     this.m_UserSymbol = strValue;
-                    this.m_TmpSymbolId = this.m_SymbolId;
                     this.SetSymbolValue(enumCurveSymbols.tcInvalid);
                     return;
                 }
