@@ -151,7 +151,7 @@ namespace TrendViewer3.Net20
 
                 if (pointsInSeq < 2)
                 {
-                    return;
+                    continue;
                 }
                 CLineStyle pStateStyle = stateTable.GetStateStyle(state);
                 Pen pPen = null;
