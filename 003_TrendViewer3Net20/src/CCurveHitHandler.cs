@@ -104,7 +104,7 @@ namespace TrendViewer3.Net20
                     cPoint.Y >= pPoint.Y - dist && cPoint.Y <= pPoint.Y + dist)
                     return (true);
             }
-            if (pos < curveData.GetSize())
+            if (pos < curveData.GetSyncCount() - 1)
             {
                 curveData.GetValue(pos + 1, ref value1, ref value2, ref value3);
                 m_pCurve.CalcPixelValue(value1, value2, ref nPoint);
