@@ -90,9 +90,9 @@ namespace TrendViewer3.Net20
     internal override Point GetPosition(int index)
     {
       if (index == 0)
-        return m_DCenter;
-      else if (index == 1)
         return m_Center;
+      else if (index == 1)
+        return m_DCenter;
       else
       {
         if (m_pCenter != Point.Empty)
@@ -110,12 +110,21 @@ namespace TrendViewer3.Net20
     internal override void SetPosition(Point point, int index)
     {
       if (index == 0)
-        m_DCenter = point;
-      else if (index == 1)
         m_Center = point;
+      else if (index == 1)
+        m_DCenter = point;
 
       if (m_pCenter != Point.Empty)
+      {
+        if (index == -1)
+        {
+          if (IsLower())
+            m_Center = point;
+          else if (IsUpper())
+            m_DCenter = point;
+        }
         m_pCenter = point;
+      }
     }
 
     internal override short GetType()
