@@ -79,9 +79,9 @@ namespace TrendViewer3.Net20
                 value = System.Math.Round(value, 2);
 
             margin.YScale(MarginWidth());
-            System.Math.Max(row.Height * m_Arrangement.GetTopRows(), margin.GetTop());
-            System.Math.Max(row.Height * m_Arrangement.GetBottomRows(), margin.GetBottom());
-            col.Height = _innerRect.Height + margin.GetTop() + margin.GetBottom();
+            double _marginTop = System.Math.Max(row.Height * m_Arrangement.GetTopRows(), margin.GetTop());
+            double _marginBottom = System.Math.Max(row.Height * m_Arrangement.GetBottomRows(), margin.GetBottom());
+            col.Height = _innerRect.Height + _marginTop + _marginBottom;
 
             if (_width != 0)
             {
@@ -98,9 +98,9 @@ namespace TrendViewer3.Net20
                 factor = System.Math.Round(value, 2);
             }
             margin.XScale(MarginWidth());
-            System.Math.Max(col.Width * m_Arrangement.GetLeftCols(), margin.GetLeft());
-            System.Math.Max(col.Width * m_Arrangement.GetRightCols(), margin.GetRight());
-            row.Width = _innerRect.Width + margin.GetLeft() + margin.GetRight();
+            double _marginLeft = System.Math.Max(col.Width * m_Arrangement.GetLeftCols(), margin.GetLeft());
+            double _marginRight = System.Math.Max(col.Width * m_Arrangement.GetRightCols(), margin.GetRight());
+            row.Width = _innerRect.Width + _marginLeft + _marginRight;
         }
 
         internal override int Calculate(CRectEx offsetRect, ref CRectEx rect, CTrendScaleList scaleList, ref CRegionData regionData, ref CScaleRegions scaleRegions, ref CButtonRegions FMButtonsRegions, ref CButtonRegions ScaleButtonRegions, ref CButtonRegions SizeButtonRegions)
