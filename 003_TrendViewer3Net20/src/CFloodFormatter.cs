@@ -113,7 +113,7 @@ internal class CFloodFormatter : CCurveFormatter
 		if (size > 0 & !(m_pFormatter2 == null))
 		{
 			i += count;
-			count = System.Math.Min(size,(blockSize - i));
+			count = System.Math.Min(size,(blockSize - count));
 			polyPos = m_pFormatter2.FillPolyline(prepareFlood, i, count, ref m_pPoints, polyPos, null, curveData.GetStatePointFrom());
 		}
 		DrawPolygon(pdc, polyPos, ref lineStyle, ref fillStyle, bIsEnvelope);
