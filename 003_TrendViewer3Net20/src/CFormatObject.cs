@@ -480,7 +480,7 @@ namespace TrendViewer3.Net20
                     }
                 }
             }
-            catch( XmlException  )
+            catch( Exception )
             {
                 return false;
             }
