@@ -367,7 +367,7 @@ namespace TrendViewer3.Net20
                 }
                 span = new TimeSpan(time.ToFileTime() - startTime.ToFileTime());
                 milliseconds = (long) ((((diff - ((long) diff)) * 86400.0) * 1000.0) + 0.5);
-                millis = string.Format("{0:d}", milliseconds % 1000L);
+                millis = string.Format("{0:d3}", milliseconds % 1000L);
                 strFormat = strFormat.Replace("ms", millis);
                 strFormat = strFormat.Replace("ss", span.Seconds.ToString("00"));
                 strFormat = strFormat.Replace("mm", span.Minutes.ToString("00"));
@@ -381,7 +381,7 @@ namespace TrendViewer3.Net20
                 return result;
             }
             int absoluteMillis = (int) ((((dValue - ((int) dValue)) * 86400.0) * 1000.0) + 0.5);
-            millis = string.Format("{0:d}", absoluteMillis % 1000);
+            millis = string.Format("{0:d3}", absoluteMillis % 1000);
             strFormat = strFormat.Replace("ms", millis);
             return string.Format(strFormat, time);
         }
