@@ -106,6 +106,9 @@ namespace TrendViewer3.Net20 {
             //  set handler via key state
             if ((useRelease & CScaleZoomHandler.IsReleaseKey(keyState)) | forceZoom) {
                 if (!CScaleZoomHandler.IsAttachKey(keyState)) {
+                    if (Count == 0) {
+                        m_Handler = eTypes.shNoHandler;
+                    }
                     return false;
                 }
                 m_Handler = eTypes.shZoom;
@@ -115,6 +118,9 @@ namespace TrendViewer3.Net20 {
             for (int i = 0; i < scaleList.GetCount(); i++) {
                 CTrendScale pScale = scaleList.GetScale(i);
                 anyAttached = anyAttached | AttachScale((short)m_Handler, point, ref pScale, scaleList, useRelease);
+            }
+            if (Count == 0) {
+                m_Handler = eTypes.shNoHandler;
             }
             return anyAttached;
         }
@@ -187,7 +193,7 @@ namespace TrendViewer3.Net20 {
 
         internal enumMouseCursor GetCurCursor(enumMouseCursor cursor) {
             enumMouseCursor pCursor = enumMouseCursor.mcTrans;  //  NOTE: all allocated handlers have SAME cursor
-            if (this[0] != null) {
+            if (Count > 0 && this[0] != null) {
                 pCursor = this[0].GetCurCursor(cursor);
                 if (IsScrollSingle()) {
                     return pCursor;
