@@ -144,7 +144,7 @@ namespace TrendViewer3.Net20
             int iXMin = ValueToPos(range.GetMinRaw());
             int iXMax = ValueToPos(range.GetMaxRaw());
 
-            rect = new CRectEx(iXMin, rect.Top, iXMax, rect.Height);
+            rect = new CRectEx(iXMin, rect.Top, iXMax, rect.Bottom);
         }
     }
 
@@ -179,7 +179,7 @@ namespace TrendViewer3.Net20
             int iXMin = ValueToPos(range.GetMin());
             int iXMax = ValueToPos(range.GetMax());
 
-            rect = new CRectEx(rect.Left, iXMin, rect.Width, iXMax);
+            rect = new CRectEx(rect.Left, iXMin, rect.Right, iXMax);
         }
     }
 
