@@ -213,7 +213,14 @@ namespace TrendViewer3.Net20
 
         public CScaleRegion GetClone()
         {
-            return (CScaleRegion)MemberwiseClone();
+            CScaleRegion clone = (CScaleRegion)MemberwiseClone();
+            clone.m_State = new LANTAVIA.Libraries.CBitmask();
+            clone.SetVertical(GetVertical());
+            clone.SetRotated(GetRotated());
+            clone.m_Regions = new LANTAVIA.Libraries.TrendLib.CRectEx[5];
+            for (int i = 0; i < 5; i++)
+                clone.m_Regions[i] = m_Regions[i].Clone();
+            return clone;
         }
 
         private LANTAVIA.Libraries.TrendLib.CRectEx MoveToThis(LANTAVIA.Libraries.TrendLib.CRectEx rect)
