@@ -436,7 +436,7 @@ namespace TrendViewer3.Net20
                 {
                     scaleTop = groupRow * this.m_RowSize.Height;
                     scaleLeft = headGroup ? 0 : marginFactor.GetLeft();
-                    scaleLeft = offsetFactor * rowColHeight;
+                    scaleLeft += offsetFactor * rowColHeight;
                     sizeFactor *= rowColHeight;
 
                     if (headGroup) additionalSideSpace += marginFactor.GetLeft();
