@@ -56,6 +56,7 @@ namespace TrendViewer3.Net20 {
 
                 m_pScale = pScale;
                 m_Point = point;
+                m_Resize = 0.0;
 
                 m_MouseHandler.SetRelease(releaseKey);
 
@@ -151,7 +152,7 @@ namespace TrendViewer3.Net20 {
             if (Region.GetRotated()) {
                 deltaPoint = Region.RotatePoint(point);
                 int delta = m_Point.X - deltaPoint.X;
-                if ((m_EchoRect.Right - delta) > m_DestRect.Bottom) {
+                if (m_pDestScale != null && (m_EchoRect.Right - delta) > m_DestRect.Bottom) {
                         return false;
                 }
 
@@ -168,7 +169,7 @@ namespace TrendViewer3.Net20 {
 
             } else {
                 int delta = m_Point.Y - deltaPoint.Y;
-                if ((m_EchoRect.Bottom - delta) > m_DestRect.Bottom) {
+                if (m_pDestScale != null && (m_EchoRect.Bottom - delta) > m_DestRect.Bottom) {
                         return false;
                 }
 
