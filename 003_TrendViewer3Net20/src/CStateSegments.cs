@@ -72,7 +72,7 @@ namespace TrendViewer3.Net20 {
         }
 
         private List<s_Range> m_State = new List<s_Range>(10);
-        private s_Range m_Current = new s_Range();
+        private s_Range m_Current = new s_Range(0, -1, -1);
         private struct s_Range {
             internal CVariantValue<int> state;
             internal int first;
