@@ -70,7 +70,13 @@ namespace TrendViewer3.Net20
 
         internal void SetWeight(int value)
         {
+            if (m_pFont == null)
+                return;
+            string name = m_pFont.Name;
+            float size = m_pFont.Size;
+            FontStyle style = m_pFont.Style;
             DeleteFont();
+            m_pFont = new Font(name, size, style);
         }
 
         internal bool GetItalic()
