@@ -107,7 +107,7 @@ namespace TrendViewer3.Net20
 
 		protected internal void ActivateTooltip(bool bActivate)
 		{
-			if (m_pToolTip.IsCreated & m_pToolTip.Enabled)
+			if (bActivate & m_pToolTip.IsCreated & m_pToolTip.Enabled)
 			{
                 m_pToolTip.SetTextColor(m_ToolTipTextColor);
                 ((System.Windows.Forms.ToolTip)m_pToolTip).ForeColor = m_ToolTipTextColor;
