@@ -217,7 +217,7 @@ namespace TrendViewer3.Net20
                 type = GetTypeTrendCurve();
             }
 
-            if(type != m_Type) {
+            if(type != m_Type || m_CurveData.GetAverage() != average) {
                 m_pFormatter = CreateFormatter(type);
             }
 

@@ -133,6 +133,19 @@ namespace TrendViewer.Tests.TrendViewer
             Assert.True(TestViewer.CountColor(bmp, Color.Red, new Rectangle(0, tv.Screen(0, 8).Y - 1, tv.Width, 3)) > 50);
         }
 
+        [Fact]
+        public void StepCurveDrawsAsStepsAgainAfterAveraging()
+        {
+            var tv = TestViewer.Show();
+            tv.LoadLine();
+            tv.GetCurve(0).TypeTrendCurve = enumCurveTypes.tcStepsRight;
+            var steps = tv.Snapshot();
+            tv.GetCurve(0).Average = true;
+            Assert.False(SamePicture(steps, tv.Snapshot()));
+            tv.GetCurve(0).Average = false;
+            Assert.True(SamePicture(steps, tv.Snapshot()));
+        }
+
         // points (x, 10x) added to the curve as 004's Curve dialog adds them
         private static void AddPoints(CTVData data, params double[] xs)
         {
