@@ -503,7 +503,7 @@ namespace TrendViewer3.Net20
 
                 if(hit > 0 && hit == (Int32)CCurveProjectionSegments.eHitPoint.hpCurve)
                 {
-                    hit = ((nFlags & 4) == 1) 
+                    hit = ((nFlags & CMouseHandler.MK_CONTROL) != 0) 
                         ? (Int32)CCurveProjectionSegments.eHitPoint.hpCurveCtrl 
                         : (Int32)CCurveProjectionSegments.eHitPoint.hpCurveShift;
                 }
