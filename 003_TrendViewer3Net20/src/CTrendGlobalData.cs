@@ -56,7 +56,10 @@ namespace TrendViewer3.Net20
             m_StripChartsStyle = enumStripChartsStyle.scNoStripCharts;
             m_BackColor        = SystemColors.ButtonFace;  
             if(m_Background != null)
+            {
                 m_Background.Dispose();
+                m_Background = null;
+            }
         }
         private void InitState()
         {
