@@ -118,7 +118,7 @@ namespace TrendViewer3.Net20
             int pos = (int)position.GetGroup();
             int row = position.GetRow();
 
-            if (pos == (int)CScalePosition.eScaleGroup.sgLeft)
+            if (pos == (int)CScalePosition.eScaleGroup.sgTop)
 			{
                 return (row == m_Matrix[pos].GetRowCount(0) - 1);
 			}
