@@ -123,9 +123,9 @@ namespace TrendViewer3.Net20
 		    enumScaleTypes type = GetTypeScale();
 
             m_Range.SetDefault(gYBasicTable[(int)type].initRange.Clone(), gYBasicTable[(int)type].range.Clone());
-			SetMainGrid(gXBasicTable[(int)type].mainGrid);
-			SetSecGrid(gXBasicTable[(int)type].secGrid);
-			SetDivGrid(gXBasicTable[(int)type].divGrid);
+			SetMainGrid(gYBasicTable[(int)type].mainGrid);
+			SetSecGrid(gYBasicTable[(int)type].secGrid);
+			SetDivGrid(gYBasicTable[(int)type].divGrid);
 
 			SetIsInit(true);
         }
