@@ -354,7 +354,7 @@ namespace TrendViewer3.Net20
 					}
 					else
 					{
-						if ( col >= srcCol && col < dstCol )
+						if ( col > srcCol && col <= dstCol )
 						{
 							pScale.ShiftLeft();
 						}
