@@ -412,6 +412,7 @@ namespace TrendViewer3.Net20
             if (System.IO.File.Exists(strFile))
             {
                 Image pImg = new Bitmap(strFile);
+                m_ImgList.Images.Clear();
                 m_ImgList.Images.Add(pImg);
                 m_UserSymbol = strFile;
                 SetValue(enumCurveSymbols.tcInvalid);
@@ -422,7 +423,7 @@ namespace TrendViewer3.Net20
 
         public override string GetUserSymbol()
         {
-            return base.GetUserSymbol();
+            return m_UserSymbol;
         }
 
         // Copy symbol to Bitmap
