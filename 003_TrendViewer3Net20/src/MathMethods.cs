@@ -11,7 +11,7 @@ namespace TrendViewer3.Net20
         public int RoundUp(double x)
         {
             double dbl = x < 0 ? -0.5 : 0.5;
-            return (int)Math.Round(x + dbl);
+            return (int)(x + dbl);
         }
     }
 }
