@@ -1375,6 +1375,9 @@ namespace TrendViewer3.Net20
         /// </summary>
         protected override void Dispose(bool disposing)
         {
+            if (disposing && (components != null))
+                components.Dispose();
+            base.Dispose(disposing);
         }
 
         #region Component Designer generated code
