@@ -89,7 +89,7 @@ namespace TrendViewer3.Net20
                     if (pCurveTimeZone != null)
                         if (isTimeZoneChanged)
                         {
-                            pCurveTimeZone.ConvertTo(m_pData.GetCurveTimeZoneInfo(), m_pData.GetDisplayTimeZoneInfo(), ref value);
+                            pCurveTimeZone.ConvertTo(m_pData.GetDisplayTimeZoneInfo(), m_pData.GetCurveTimeZoneInfo(), ref value);
                         }
 
                     m_pData.SetXValue(value);
@@ -136,7 +136,7 @@ namespace TrendViewer3.Net20
                     if (pCurveTimeZone != null)
                         if (isTimeZoneChanged)
                         {
-                            pCurveTimeZone.ConvertTo(m_pData.GetCurveTimeZoneInfo(), m_pData.GetDisplayTimeZoneInfo(), ref xValue);
+                            pCurveTimeZone.ConvertTo(m_pData.GetDisplayTimeZoneInfo(), m_pData.GetCurveTimeZoneInfo(), ref xValue);
                         }
 
                     m_pData.SetXValue(xValue);
@@ -183,7 +183,7 @@ namespace TrendViewer3.Net20
                     if (pCurveTimeZone != null)
                         if (isTimeZoneChanged)
                         {
-                            pCurveTimeZone.ConvertTo(m_pData.GetCurveTimeZoneInfo(), m_pData.GetDisplayTimeZoneInfo(), ref xValue);
+                            pCurveTimeZone.ConvertTo(m_pData.GetDisplayTimeZoneInfo(), m_pData.GetCurveTimeZoneInfo(), ref xValue);
                         }
 
                     m_pData.SetXValue(xValue);
