@@ -24,7 +24,7 @@ namespace TrendViewer3.Net20
         }
 
         private LANTAVIA.Libraries.CBitmask              m_State     = new LANTAVIA.Libraries.CBitmask();
-        private LANTAVIA.Libraries.TrendLib.CRectEx[]    m_Regions   = new LANTAVIA.Libraries.TrendLib.CRectEx[5];
+        private LANTAVIA.Libraries.TrendLib.CRectEx[]    m_Regions   = new LANTAVIA.Libraries.TrendLib.CRectEx[(int)eScRegion.srLastRegion];
         private LANTAVIA.Libraries.TrendLib.CRectEx      m_TrendRect = new LANTAVIA.Libraries.TrendLib.CRectEx();
         private LANTAVIA.Libraries.TrendLib.CRectEx      m_CurveRect = new LANTAVIA.Libraries.TrendLib.CRectEx();
 
@@ -39,7 +39,7 @@ namespace TrendViewer3.Net20
         internal void Clear()
         {
             SetRectEmpty();
-            for (int i = 0; i < 5; i++)
+            for (int i = 0; i < (int)eScRegion.srLastRegion; i++)
             {
                 m_Regions[i].SetRectEmpty();
             }
@@ -168,7 +168,7 @@ namespace TrendViewer3.Net20
 
         internal void SetRect(short srId, LANTAVIA.Libraries.TrendLib.CRectEx rect)
         {
-            if (srId >= 0 && srId < 5)
+            if (srId >= 0 && srId < (int)eScRegion.srLastRegion)
                 m_Regions[srId] = rect;
         }
 
@@ -208,7 +208,7 @@ namespace TrendViewer3.Net20
 
         private bool IsValid(short srId)
         {
-            return ((srId >= 0) && (srId < 5));
+            return ((srId >= 0) && (srId < (int)eScRegion.srLastRegion));
         }
 
         public CScaleRegion GetClone()
@@ -217,8 +217,8 @@ namespace TrendViewer3.Net20
             clone.m_State = new LANTAVIA.Libraries.CBitmask();
             clone.SetVertical(GetVertical());
             clone.SetRotated(GetRotated());
-            clone.m_Regions = new LANTAVIA.Libraries.TrendLib.CRectEx[5];
-            for (int i = 0; i < 5; i++)
+            clone.m_Regions = new LANTAVIA.Libraries.TrendLib.CRectEx[(int)eScRegion.srLastRegion];
+            for (int i = 0; i < (int)eScRegion.srLastRegion; i++)
                 clone.m_Regions[i] = m_Regions[i].Clone();
             return clone;
         }
@@ -232,7 +232,7 @@ namespace TrendViewer3.Net20
 
         private void InitRegions()
         {
-            for (int i = 0; i < 5; i++)
+            for (int i = 0; i < (int)eScRegion.srLastRegion; i++)
                 m_Regions[i] = new LANTAVIA.Libraries.TrendLib.CRectEx();
         }
     }
