@@ -240,20 +240,8 @@ namespace LANTAVIA.Libraries.TrendLib
 
         public void Rotate(Point center, int angle)
         {
-            C90Matrix c90Matrix = new C90Matrix(angle);
-            Rectangle rect = CloneAsRectangle();
-            rect.Offset(-center.X,-center.Y);
-            Point p1 = new Point(rect.Left,rect.Top);
-            Point p2 = new Point(rect.Right,rect.Bottom);
-            Point p1T = c90Matrix.Rotate(p1);
-            Point p2T = c90Matrix.Rotate(p2);
-            rect.X      = p1T.X;
-            rect.Y      = p1T.Y;
-            rect.Width  = p2T.X-p1T.X;
-            rect.Height = p2T.Y-p1T.Y;
-            rect.Offset(center.X,center.Y);
-            Normalize(ref rect);
-            m_Rectangle = new Rectangle(rect.X,rect.Y,rect.Width,rect.Height);
+            this.Offset(-center.X,-center.Y);
+            RotateTrans(angle, center.X, center.Y);
         }
 
         public void MoveToOrigin()

@@ -214,9 +214,7 @@ namespace TrendViewer3.Net20
         public CScaleRegion GetClone()
         {
             CScaleRegion clone = (CScaleRegion)MemberwiseClone();
-            clone.m_State = new LANTAVIA.Libraries.CBitmask();
-            clone.SetVertical(GetVertical());
-            clone.SetRotated(GetRotated());
+            clone.m_State = m_State.Clone();
             clone.m_Regions = new LANTAVIA.Libraries.TrendLib.CRectEx[(int)eScRegion.srLastRegion];
             for (int i = 0; i < (int)eScRegion.srLastRegion; i++)
                 clone.m_Regions[i] = m_Regions[i].Clone();
