@@ -40,7 +40,7 @@ Public MustInherit Class CFxPageTrend
     Private Function AddPageItems() As Boolean
         Try
             AddPageItems = ReadTrendData()
-            Return True
+            Return AddPageItems
 
         Catch ex As Exception
             Return False
@@ -111,7 +111,9 @@ Public MustInherit Class CFxPageTrend
         Dim row As Long
         Dim fileName As String
         row = m_VsFlex.RowSel
-        m_OpenFileDialog.ShowDialog()
+        If m_OpenFileDialog.ShowDialog() <> DialogResult.OK Then
+            Exit Sub
+        End If
         fileName = m_OpenFileDialog.FileName
         m_VsFlex.TextMatrix(row, 2) = fileName
 
