@@ -95,7 +95,7 @@ Public Class CTestFunc
         Dim i As Long
         For i = 0 To count - 1
             values(i) = Me.Sinus(xstart)
-            xstart += 1
+            xstart += stepVal
         Next
     End Sub
 
@@ -127,7 +127,7 @@ Public Class CTestFunc
         xstart = start
         Dim i As Long
         For i = 0 To count - 1
-            values(i) = Me.GetRandomNum(minY, maxY)
+            values(i) = Me.GetRandomNum(minY, maxY - 1)
             xstart += stepVal
         Next
     End Sub
