@@ -53,7 +53,7 @@ Public Class CfrmCurve
             Return
         End If
         txtState.Enabled = False
-        m_bIsState = True
+        m_bIsState = False
     End Sub
 
     Private Sub AddData(ByVal curveId As Integer, ByVal xValues() As Object, ByVal yValues() As Object, ByVal eValues As Object, ByVal isState As Boolean, ByVal count As Long, ByVal capture As Boolean)
@@ -75,7 +75,7 @@ Public Class CfrmCurve
         Next nIndex
         ' Only count points are handed on, so the extra element at index count is not passed.
         tvData.AddXData(dXData, count)
-        tvData.AddYData(dYData, nStates, True, count)
+        tvData.AddYData(dYData, nStates, isState, count)
     End Sub
 
     Private Sub GetData(ByVal curveId As Long, ByRef xValues() As Object, ByRef yValues() As Object, ByVal start As Long, ByVal count As Long)
