@@ -12,7 +12,7 @@ Public Class CfrmEvent
     Public Sub InitializeDialog(ByVal tv As TrendViewer)
         Me.m_Trend = tv
         Me.m_TestEvent = New CEventPostPreDraw
-        Me.Text = "TV3.Net " & Me.Text
+        If Not Me.Text.StartsWith("TV3.Net ") Then Me.Text = "TV3.Net " & Me.Text
         Me.m_PreClick = False
         Me.m_PostClick = False
     End Sub
