@@ -110,8 +110,9 @@ Public Class CfrmLineState
     End Sub
 
     Private Sub lblColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblColor.Click
-        Me.CmnColorDialog.ShowDialog()
-        ' If the dialog is cancelled, the colour it held before is applied.
-        Me.lblColor.BackColor = Me.CmnColorDialog.Color
+        If Me.CmnColorDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
+            ' If the dialog is cancelled, the label keeps its colour.
+            Me.lblColor.BackColor = Me.CmnColorDialog.Color
+        End If
     End Sub
 End Class
