@@ -12,8 +12,9 @@ Public Class CfrmOutput
     Public Sub InitializeDialog()
         Me.lstOutput.Items.Clear()
         Me.m_Count = 0
+        Me.m_LastMsg = String.Empty
         Me.m_Once = True
-        Me.Text = "TV3.Net " & Me.Text
+        If Not Me.Text.StartsWith("TV3.Net ") Then Me.Text = "TV3.Net " & Me.Text
     End Sub
 
     ''' <summary>
@@ -42,5 +43,6 @@ Public Class CfrmOutput
     End Sub
     Private Sub cmdClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClear.Click
         Me.lstOutput.Items.Clear()
+        Me.m_LastMsg = String.Empty
     End Sub
 End Class
