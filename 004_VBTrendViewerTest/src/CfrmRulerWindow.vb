@@ -21,7 +21,7 @@ Public Class CfrmRulerWindow
     Private Sub CfrmRulerWindow_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
         Ctl_LegendWnd1.Top = 0
         Ctl_LegendWnd1.Left = 0
-        Ctl_LegendWnd1.Width = Me.Width
-        Ctl_LegendWnd1.Height = Me.Height
+        Ctl_LegendWnd1.Width = Me.ClientSize.Width
+        Ctl_LegendWnd1.Height = Me.ClientSize.Height
     End Sub
 End Class
