@@ -209,23 +209,25 @@ Public Class CfrmXScale
         Dim scaleRange As CTVRange = selScale.Range
 
         ' All four boxes are parsed before any range value is assigned. Text that fails to parse
-        ' throws before the scale is partly changed.
+        ' ends the click before the scale is partly changed.
         If selScale.Type = enumScaleTypes.tsTime Then
-            Dim dtMin As Date = Date.Parse(Me.txtXCurMin.Text)
-            Dim dtMax As Date = Date.Parse(Me.txtXCurMax.Text)
+            Dim dtMin, dtMax, dtMin1, dtMax1 As Date
+            If Not Date.TryParse(Me.txtXCurMin.Text, dtMin) Then Exit Sub
+            If Not Date.TryParse(Me.txtXCurMax.Text, dtMax) Then Exit Sub
 
-            Dim dtMin1 As Date = Date.Parse(Me.txtXMin.Text)
-            Dim dtMax1 As Date = Date.Parse(Me.txtXMax.Text)
+            If Not Date.TryParse(Me.txtXMin.Text, dtMin1) Then Exit Sub
+            If Not Date.TryParse(Me.txtXMax.Text, dtMax1) Then Exit Sub
             scaleRange.ActualMin = dtMin.ToOADate()
             scaleRange.ActualMax = dtMax.ToOADate()
             scaleRange.Min = dtMin1.ToOADate()
             scaleRange.Max = dtMax1.ToOADate()
         Else
-            Dim minVal As Double = Convert.ToDouble(Me.txtXCurMin.Text)
-            Dim maxVal As Double = Convert.ToDouble(Me.txtXCurMax.Text)
+            Dim minVal, maxVal, minValue, maxValue As Double
+            If Not Double.TryParse(Me.txtXCurMin.Text, minVal) Then Exit Sub
+            If Not Double.TryParse(Me.txtXCurMax.Text, maxVal) Then Exit Sub
 
-            Dim minValue As Double = Convert.ToDouble(Me.txtXMin.Text)
-            Dim maxValue As Double = Convert.ToDouble(Me.txtXMax.Text)
+            If Not Double.TryParse(Me.txtXMin.Text, minValue) Then Exit Sub
+            If Not Double.TryParse(Me.txtXMax.Text, maxValue) Then Exit Sub
             scaleRange.ActualMin = minVal
             scaleRange.ActualMax = maxVal
             scaleRange.Min = minValue

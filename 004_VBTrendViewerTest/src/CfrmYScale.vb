@@ -136,11 +136,11 @@ Public Class CfrmYScale
 
         Dim YScale As TrendViewer3.Net20.CTVYScale = m_Trend.GetYScale(nID)
         Dim Range As TrendViewer3.Net20.CTVRange = YScale.Range
-        YCurMin = Convert.ToDouble(Me.txtYCurMin.Text)
-        YCurMax = Convert.ToDouble(Me.txtYCurMax.Text)
+        If Not Double.TryParse(Me.txtYCurMin.Text, YCurMin) Then Exit Sub
+        If Not Double.TryParse(Me.txtYCurMax.Text, YCurMax) Then Exit Sub
 
-        YMin = Convert.ToDouble(Me.txtYMin.Text)
-        YMax = Convert.ToDouble(Me.txtYMax.Text)
+        If Not Double.TryParse(Me.txtYMin.Text, YMin) Then Exit Sub
+        If Not Double.TryParse(Me.txtYMax.Text, YMax) Then Exit Sub
 
         Range.ActualMin = YCurMin
         Range.ActualMax = YCurMax
