@@ -48,6 +48,19 @@ Public Class CurveDialogTests
         Box(dialog, "txtCount").Text = "not a number"
         ProgramFixture.Click(dialog, "cmdAddData")
         Assert.Equal(20 * functions.Items.Count, tv.GetCurve(0).Data.GetYDataCount())
+        ' random values stay inside the Y scale's range
+        Dim range = tv.GetCurve(0).YScale.Range
+        range.ActualMin = 0.2
+        range.ActualMax = 0.8
+        range.Min = 0
+        range.Max = 1
+        functions.SelectedIndex = 4
+        Box(dialog, "txtCount").Text = "20"
+        ProgramFixture.Click(dialog, "cmdAddData")
+        Dim ys() As Double = Nothing, states() As Integer = Nothing
+        tv.GetCurve(0).Data.GetYData(20 * functions.Items.Count, ys, states, False, 20, False)
+        Assert.InRange(ys.Max(), range.Min, range.Max)
+        Assert.InRange(ys.Min(), range.Min, range.Max)
     End Sub
 
     <Fact>
@@ -127,8 +140,13 @@ Public Class CurveDialogTests
         Box(dialog, "txtCount").Text = "5"
         ProgramFixture.Click(dialog, "cmdAddData")
         Assert.Equal(2, tv.GetCurve(0).Data.State)
+        Box(dialog, "txtState").Text = "3"
         ProgramFixture.Find(Of CheckBox)(dialog, "chkState").Checked = False
         Assert.False(Box(dialog, "txtState").Enabled)
+        ' unchecked, added data carries no state
+        ProgramFixture.Click(dialog, "cmdAddData")
+        Assert.Equal(10, tv.GetCurve(0).Data.GetYDataCount())
+        Assert.Equal(2, tv.GetCurve(0).Data.State)
     End Sub
 
     <Fact>
@@ -148,10 +166,16 @@ Public Class CurveDialogTests
         Dim states As New VBTrendViewerTest.CfrmLineState()
         states.InitializeDialog(tv, 0)
         states.Show(dialog)
+        ' a colour dialog that is cancelled leaves the style's colour
+        Dim label = ProgramFixture.Find(Of Label)(states, "lblColor")
+        label.BackColor = Color.Red
+        MainFormTests.AnswerNextDialog(Sub(shown) CType(shown.CancelButton, Button).PerformClick())
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(label, New Object() {EventArgs.Empty})
         ProgramFixture.Find(Of TextBox)(states, "txtWidth").Text = "4"
         ProgramFixture.Click(states, "cmdSetState")
         Dim index = ProgramFixture.Find(Of ComboBox)(states, "cboIndex").SelectedIndex
         Assert.Equal(4, tv.GetCurve(0).GetStateStyle(index).LineStyle.Width)
+        Assert.Equal(Color.Red.ToArgb(), tv.GetCurve(0).GetStateStyle(index).LineStyle.Color.ToArgb())
     End Sub
 
 End Class

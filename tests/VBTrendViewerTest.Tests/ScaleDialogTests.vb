@@ -23,6 +23,10 @@ Public Class ScaleDialogTests
         ProgramFixture.Click(dialog, "cmdSet")
         Assert.Equal(5.0, tv.GetXScale(0).Range.ActualMin)
         Assert.Equal(50.0, tv.GetXScale(0).Range.ActualMax)
+        ' an empty box leaves the range as it is
+        ProgramFixture.Find(Of TextBox)(dialog, "txtXCurMin").Text = ""
+        ProgramFixture.Click(dialog, "cmdSet")
+        Assert.Equal(5.0, tv.GetXScale(0).Range.ActualMin)
         ProgramFixture.Click(dialog, "cmdCapture")
     End Sub
 
@@ -42,6 +46,10 @@ Public Class ScaleDialogTests
         Assert.Equal(40.0, tv.GetYScale(2).Range.ActualMax)
         ProgramFixture.Click(dialog, "cmdGet")
         Assert.Equal(20.0, CDbl(ProgramFixture.Find(Of TextBox)(dialog, "txtYCurMin").Text))
+        ' text that is no number leaves the range as it is
+        ProgramFixture.Find(Of TextBox)(dialog, "txtYCurMax").Text = "forty"
+        ProgramFixture.Click(dialog, "cmdSet")
+        Assert.Equal(40.0, tv.GetYScale(2).Range.ActualMax)
     End Sub
 
 End Class
