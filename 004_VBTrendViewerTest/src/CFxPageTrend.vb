@@ -39,8 +39,7 @@ Public MustInherit Class CFxPageTrend
 
     Private Function AddPageItems() As Boolean
         Try
-            AddPageItems = ReadTrendData()
-            Return AddPageItems
+            Return ReadTrendData()
 
         Catch ex As Exception
             Return False
