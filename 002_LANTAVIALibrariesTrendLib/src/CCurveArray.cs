@@ -205,7 +205,7 @@ namespace LANTAVIA.Libraries.TrendLib
 
         public void Delete()
         {
-            if (m_pXValues != null)
+            if (m_pXValues != null && !IsSharedX())
             {
                 m_pXValues.Clear();
             }                
@@ -220,11 +220,9 @@ namespace LANTAVIA.Libraries.TrendLib
           if (IsSharedX()) 
           {
             // only Reset pointer nut free memory !
-            return;
+            m_pXSingle = null;
           }
           m_pXValues = null;
-          m_YValues = null;
-          m_SValues = null;
         }
 
         public void Clear()
@@ -384,7 +382,7 @@ namespace LANTAVIA.Libraries.TrendLib
             yValue = y2Value;
             return true;
           }
-          if (x1Value == x2Value || y1Value == y2Value )
+          if (x1Value == x2Value)
           {
             /* avoid divide by 0 */
             return true;

@@ -104,6 +104,24 @@ namespace TrendViewer.Tests.TrendLib
             var y = new CVariantValue<double>(TypeCode.Double);
             Assert.True(curve.GetInterpolateYValue(V(2.5), ref y));
             Assert.Equal(17.5, D(y));
+            curve.AddValue(V(5), V(40), new CVariantValue<int>(TypeCode.Empty));
+            Assert.True(curve.GetInterpolateYValue(V(4.5), ref y));   // a level segment
+            Assert.Equal(40.0, D(y));
+        }
+
+        [Fact]
+        public void CurveArrayIsCreatedAgainAndDeletedWithoutItsSharedX()
+        {
+            var curve = new CCurveArray();
+            Assert.True(curve.Create(16, TypeCode.DateTime));
+            Assert.True(curve.Create(16, TypeCode.DateTime));   // the x array holds doubles
+            curve.AddValue(V(1), V(10), new CVariantValue<int>(TypeCode.Empty));
+            var other = new CCurveArray();
+            other.Create(16, TypeCode.Double);
+            other.SetSharedX(ref curve);
+            other.Delete();
+            Assert.False(other.IsSharedX());
+            Assert.Equal(1, curve.GetXValues().GetCount());
         }
 
         [Fact]
