@@ -246,6 +246,7 @@ namespace LANTAVIA.Libraries.EventLog {
 
     public class CNtEventLog : CEventLog {
 		private EventLog m_EventLog;
+		private string m_LogName;
 		private EventLogEntryType[] m_Levels = {
 				EventLogEntryType.SuccessAudit, // lgNone
 				EventLogEntryType.Information, // lgInfo
@@ -297,6 +298,7 @@ namespace LANTAVIA.Libraries.EventLog {
 			m_EventLog.MachineName = serverName;
 			m_EventLog.Source =  sourceName;
 			m_EventLog.Log = logName;
+			m_LogName = logName;
 			if (message != string.Empty) {
 				Report (2, 0, message);
 			}
@@ -338,7 +340,7 @@ namespace LANTAVIA.Libraries.EventLog {
         {
             try
             {
-                EventLog.Delete(m_EventLog.Source, m_EventLog.MachineName);
+                EventLog.Delete(m_LogName, m_EventLog.MachineName);
             }
             catch (Exception)
             {

@@ -121,6 +121,12 @@ namespace TrendViewer.Tests.EventLog
             Assert.Empty(Entries());
             m_Log.Remove();
             Assert.False(System.Diagnostics.EventLog.SourceExists(m_Source));
+
+            // a log that could not be created falls back to the application log, which stays
+            var fallback = new CNtEventLog();
+            fallback.Create(".", string.Empty);
+            fallback.Remove();
+            Assert.True(System.Diagnostics.EventLog.Exists("Application"));
         }
     }
 }
